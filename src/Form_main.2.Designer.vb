@@ -1,0 +1,52 @@
+Partial Class Form_main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Button_refresh As Button
+    Friend WithEvents DateTimePicker_from As DateTimePicker
+    Friend WithEvents DateTimePicker_to As DateTimePicker
+    Friend WithEvents CheckBox_auto_refresh As CheckBox
+    Friend WithEvents Timer1 As Timer
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage_event As TabPage
+    Friend WithEvents DataGridView_collected_data As DataGridView
+    Friend WithEvents TabPage_device As TabPage
+    Friend WithEvents Label_from As Label
+    Friend WithEvents Label_to As Label
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents ФайлToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents menu_exit As ToolStripMenuItem
+    Friend WithEvents НастройкиToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents АдминToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ОбъектыToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents СервисToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents СобытиеToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents НарядToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents СправкаToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_About As ToolStripMenuItem
+    Friend WithEvents TabPage_nariad As TabPage
+    Friend WithEvents DataGridView_objects_data As DataGridView
+    Friend WithEvents DataGridView_nariad_data As DataGridView
+    Friend WithEvents TabControl_detal As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents WebBrowser1 As WebBrowser
+    Friend WithEvents DataGridView_event_detals As DataGridView
+    Friend WithEvents Label_object As Label
+    Friend WithEvents Button_object_save As Button
+    Friend WithEvents Button_nariad_save As Button
+    Friend WithEvents TabPage_admin As TabPage
+    Friend WithEvents Button_admin_save As Button
+    Friend WithEvents DataGridView_admin As DataGridView
+    Friend WithEvents CheckBox_without_period_event As CheckBox
+    Friend WithEvents ComboBox_object As ComboBox
+    Friend WithEvents CheckBox_last_event As CheckBox
+    Friend WithEvents TabPage_report As TabPage
+    Friend WithEvents TabPage_export As TabPage
+    Friend WithEvents ОтчетыToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents КомандыToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ЭкспортToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ComboBox_map_type As ComboBox
+    Friend WithEvents Button_send As Button
+    Friend WithEvents TabPage_color As TabPage
+    Friend WithEvents Button_color_save As Button
+End Class
