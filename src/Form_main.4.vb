@@ -138,6 +138,20 @@ Partial Public Class Form_main
     ' vkladka balance
     '------------------------------------------------------------------------------------------------------------------
 
+    ''' <summary>
+    ''' The current balance is balance_after of the account's history row with the highest id.
+    ''' </summary>
+    Private Sub calc_current_balance()
+        Try
+            Dim command As New MySqlCommand("SELECT balance_after FROM history_changes_balance WHERE account_id=@account_id ORDER BY id DESC LIMIT 1", conn)
+            command.Parameters.AddWithValue("@account_id", account_id)
+            Using reader As MySqlDataReader = command.ExecuteReader()
+                If reader.Read() Then current_balance = reader.GetDouble(0)
+            End Using
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Private Sub load_balance_data()
         ' No command builder is attached to da_b. Shows up to 10000 entries up to to_date, newest
         ' id first, with no lower date bound. to_date is whatever load_nariad_data last stored,
