@@ -295,7 +295,6 @@ Partial Public Class Form_main
                 DataGridView_collected_data.Columns.Item(0).Width = MIN_STOYANKA_LEN
                 DataGridView_collected_data.Columns.Item(1).Width = 150
                 DataGridView_collected_data.Columns.Item(2).Width = 310
-                DataGridView_collected_data.Columns.Item(9).Width = 0
                 ' event_id stays in the table for the sort but is hidden.
                 DataGridView_collected_data.Columns.Item(9).Visible = False
                 collected_data_first = True

@@ -109,14 +109,11 @@ Partial Public Class Form_main
             Else
                 DataGridView_objects_data.Columns(USER_COL).ReadOnly = True
             End If
-            ' account_id and object_id stay in the table but are locked and hidden, both by zero
-            ' width and Visible False.
+            ' account_id and object_id stay in the table but are locked and hidden.
             DataGridView_objects_data.Columns(ACCOUNT_ID_COL).ReadOnly = True
             DataGridView_objects_data.Columns(15).ReadOnly = True
 
-            DataGridView_objects_data.Columns(ACCOUNT_ID_COL).Width = 0
             DataGridView_objects_data.Columns(ACCOUNT_ID_COL).Visible = False
-            DataGridView_objects_data.Columns(15).Width = 0
             DataGridView_objects_data.Columns(15).Visible = False
 
         Catch ex As Exception

@@ -263,9 +263,7 @@ Partial Public Class Form_main
             ' to locate rows on update.
             DataGridView_notification.Columns(3).ReadOnly = True
             DataGridView_notification.Columns(4).ReadOnly = True
-            DataGridView_notification.Columns(3).Width = 0
             DataGridView_notification.Columns(3).Visible = False
-            DataGridView_notification.Columns(4).Width = 0
             DataGridView_notification.Columns(4).Visible = False
 
             ' The SMS flag and phone list stay in each row but are not shown.
@@ -274,9 +272,7 @@ Partial Public Class Form_main
 
             DataGridView_notification.Columns(11).ReadOnly = True
             DataGridView_notification.Columns(12).ReadOnly = True
-            DataGridView_notification.Columns(11).Width = 0
             DataGridView_notification.Columns(11).Visible = False
-            DataGridView_notification.Columns(12).Width = 0
             DataGridView_notification.Columns(12).Visible = False
 
             '-----------------------------------
@@ -350,9 +346,7 @@ Partial Public Class Form_main
                 '----------------------------------------------------
             End If
 
-            DataGridView_autoreplace.Columns(3).Width = 0
             DataGridView_autoreplace.Columns(3).Visible = False
-            DataGridView_autoreplace.Columns(4).Width = 0
             DataGridView_autoreplace.Columns(4).Visible = False
 
             '-----------------------------------
@@ -424,9 +418,7 @@ Partial Public Class Form_main
                 '----------------------------------------------------
             End If
 
-            DataGridView_text_color.Columns(3).Width = 0
             DataGridView_text_color.Columns(3).Visible = False
-            DataGridView_text_color.Columns(4).Width = 0
             DataGridView_text_color.Columns(4).Visible = False
 
             '-----------------------------------

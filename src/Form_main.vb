@@ -182,4 +182,61 @@ Partial Public Class Form_main
     ''' initialising, which happens asynchronously.
     ''' </summary>
     Friend WithEvents WebView21 As Microsoft.Web.WebView2.WinForms.WebView2
+
+    'Запуск: настройки из реестра, авторизация, загрузка данных учетной записи
+    Private Sub Form_main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        startup = True
+        db_server = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_server", db_server_default)
+        db_port = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_port", db_port_default)
+        data_base_name = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "data_base_name", data_base_name_default)
+        db_user_name = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_name", db_user_name_default)
+        db_user_password = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_password", db_user_password_default)
+        url_server = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "url_server", url_server_default)
+        button_color = Button_object_save.BackColor
+        color_attention = Color.Red
+
+        conn = New MySqlConnection
+        open_connect_file()
+        LoginForm1.ShowDialog()
+        connect_to_db()
+
+        Dim account_exist As Boolean = False
+        Try
+            Dim command As New MySqlCommand("SELECT account_id, account, price_per_sms, credit FROM accounts WHERE account=@account AND account_password=@account_password", conn)
+            command.Parameters.AddWithValue("@account", db_account_name)
+            command.Parameters.AddWithValue("@account_password", db_account_password)
+            Using table As MySqlDataReader = command.ExecuteReader()
+                If table.Read() Then
+                    account_exist = True
+                    account_id = table.GetInt32(0)
+                    account_name = table.GetString(1)
+                    price_per_sms = table.GetDouble(2)
+                    credit = table.GetDouble(3)
+                End If
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+        If Not account_exist Then
+            If gui_lang = "UA" Then MsgBox("Невірний обліковий запис або пароль")
+            If gui_lang = "RU" Then MsgBox("Неверная учетная запись или пароль")
+            If gui_lang = "EN" Then MsgBox("Invalid account or password")
+            If Not conn Is Nothing Then conn.Close()
+            Me.Close()
+            End
+        End If
+
+        user_profile_refresh(True)
+        google_map_template()
+        ComboBox_map_type.SelectedIndex = 0
+        load_object_data()
+        calc_current_balance()
+        ' The language choice relabels the window, fills the report, map and sum lists and builds
+        ' the object lists from the objects grid.
+        If gui_lang = "UA" Then ComboBox_gui_lang.SelectedIndex = 0
+        If gui_lang = "EN" Then ComboBox_gui_lang.SelectedIndex = 1
+        If gui_lang = "RU" Then ComboBox_gui_lang.SelectedIndex = 2
+        Button_refresh_Click(Me, EventArgs.Empty)
+        startup = False
+    End Sub
 End Class

@@ -13,13 +13,29 @@ Module Program
     ''' <summary>Fills the sign-in dialog before OK is clicked.</summary>
     Public OnLogin As Action(Of LoginForm1)
 
+    Public ReadOnly Forms As Monitor_MIDALIO.My.MyProject.MyForms = Monitor_MIDALIO.My.MyProject.Forms
+    Public Const KEY As String = "HKEY_CURRENT_USER\Monitor_MIDALIO"
+    Public Const CONNECTION As String = "server=127.0.0.1;port=3306;user id=root;database=midalio;charset=utf8"
+
     <STAThread>
     Function Main(args As String()) As Integer
+        ' The program's settings point it at the local test database and web address.
+        Microsoft.Win32.Registry.SetValue(KEY, "db_server", "127.0.0.1")
+        Microsoft.Win32.Registry.SetValue(KEY, "url_server", "http://127.0.0.1/monitor/")
         Dim watcher As New Timer With {.Interval = 50}
         AddHandler watcher.Tick, AddressOf AnswerDialogs
         watcher.Start()
+        ' A child run: sign in as asked, in a process of its own, for the paths that end it.
+        If args.Length = 5 AndAlso args(0) = "--sign-in" Then
+            SignIn(args(1), args(2), args(3), args(4))
+            Console.WriteLine("signed in")
+            Return 0
+        End If
 
         Run("job 3: the login language relabels the dialog, is kept and sets the link", AddressOf LoginTests.LanguageRelabelsAndIsKept)
+        Run("job 2: sign-in opens the account's objects, events and rights", AddressOf LoginTests.SignInShowsTheAccount)
+        Run("job 2: a user with fewer rights sees fewer buttons", AddressOf LoginTests.RightsHideButtons)
+        Run("job 2: a wrong password, user or account ends the program with a message", AddressOf LoginTests.WrongSignInEnds)
 
         Console.WriteLine($"{Passed} passed, {Failed} failed")
         Return If(Failed = 0, 0, 1)
@@ -37,6 +53,50 @@ Module Program
             Console.WriteLine("FAIL " & name & ": " & ex.ToString())
         End Try
     End Sub
+
+    ''' <summary>Starts the main window as the program does and signs in through LoginForm1.</summary>
+    Function SignIn(account As String, password As String, user As String, userPassword As String, Optional lang As String = "EN") As Form_main
+        Microsoft.Win32.Registry.SetValue(KEY, "gui_lang", lang)
+        OnLogin = Sub(login)
+                      login.TextBox_account.Text = account
+                      login.TextBox_account_password.Text = password
+                      login.TextBox_user.Text = user
+                      login.TextBox_user_password.Text = userPassword
+                  End Sub
+        Dim main = Forms.Form_main
+        main.Show()
+        Application.DoEvents()
+        Return main
+    End Function
+
+    ''' <summary>Sets the period to 2026-12-01, the day of the test events, and presses Refresh.</summary>
+    Sub ShowDay(main As Form_main)
+        main.DateTimePicker_from.Value = New Date(2026, 12, 1)
+        main.DateTimePicker_to.Value = New Date(2026, 12, 1, 23, 59, 59)
+        main.Button_refresh.PerformClick()
+    End Sub
+
+    Function Rows(grid As DataGridView) As List(Of DataGridViewRow)
+        Return grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
+    End Function
+
+    ''' <summary>Runs SQL on the test database and gives the first column of the first row.</summary>
+    Function Sql(text As String) As Object
+        Using c As New MySqlConnection(CONNECTION)
+            c.Open()
+            Return New MySqlCommand(text, c).ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>Runs this test program as a child that signs in with the given values.</summary>
+    Function SignInChild(ParamArray values() As String) As (ExitCode As Integer, Output As String)
+        Dim info As New ProcessStartInfo("mono", """" & Reflection.Assembly.GetExecutingAssembly().Location & """ --sign-in " & String.Join(" ", values)) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p = Process.Start(info)
+            Dim output = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return (p.ExitCode, output)
+        End Using
+    End Function
 
     Sub Check(condition As Boolean, what As String)
         If Not condition Then Throw New Exception(what)
