@@ -22,9 +22,10 @@ Public Class Form_sensor_detals
 
     Private Sub Button_save_object_Click(sender As Object, e As EventArgs) Handles Button_save_object.Click
         Try
-            ' The current-culture date text may hold ':', spaces or dots, and ':' is not allowed
-            ' in a Windows file name.
+            ' The current-culture date text may hold ':', '/', spaces or dots, and ':' and '/' are
+            ' not allowed in a file name.
             Dim t_name As String = Replace(Date.Now, ":", "-")
+            t_name = Replace(t_name, "/", "-")
             t_name = Replace(t_name, " ", "-")
             t_name = Replace(t_name, ".", "-")
             t_name = "Graph_" & t_name

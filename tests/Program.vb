@@ -35,6 +35,8 @@ Module Program
         Run("job 3: the login language relabels the dialog, is kept and sets the link", AddressOf LoginTests.LanguageRelabelsAndIsKept)
         Run("job 2: sign-in opens the account's objects, events and rights", AddressOf LoginTests.SignInShowsTheAccount)
         Run("job 2: a user with fewer rights sees fewer buttons", AddressOf LoginTests.RightsHideButtons)
+        Run("job 20: the map page gets the event's marker, placemark and route", AddressOf MapChartTests.MapShowsTheEvent)
+        Run("jobs 11, 12: a sensor report row opens the chart, which saves a PNG", AddressOf MapChartTests.ChartWindowShowsTheSensor)
         Run("job 2: a wrong password, user or account ends the program with a message", AddressOf LoginTests.WrongSignInEnds)
 
         Console.WriteLine($"{Passed} passed, {Failed} failed")
@@ -53,6 +55,10 @@ Module Program
             Console.WriteLine("FAIL " & name & ": " & ex.ToString())
         End Try
     End Sub
+
+    Function Buttons(parent As Control) As IEnumerable(Of Button)
+        Return parent.Controls.OfType(Of Button).Concat(parent.Controls.Cast(Of Control).SelectMany(Function(c) Buttons(c)))
+    End Function
 
     ''' <summary>Starts the main window as the program does and signs in through LoginForm1.</summary>
     Function SignIn(account As String, password As String, user As String, userPassword As String, Optional lang As String = "EN") As Form_main
@@ -109,6 +115,9 @@ Module Program
                 Console.WriteLine("message: " & text)
                 Messages.Add(text)
                 f.DialogResult = Answer
+            ElseIf f.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm" AndAlso f.Visible Then
+                ' A file dialog is accepted with the name the program proposes.
+                Buttons(f).First(Function(b) b.Text = "Save").PerformClick()
             ElseIf TypeOf f Is LoginForm1 AndAlso f.Modal AndAlso f.Visible Then
                 OnLogin?.Invoke(DirectCast(f, LoginForm1))
                 DirectCast(f, LoginForm1).OK.PerformClick()
