@@ -15,7 +15,7 @@ Module Program
 
     Public ReadOnly Forms As Monitor_MIDALIO.My.MyProject.MyForms = Monitor_MIDALIO.My.MyProject.Forms
     Public Const KEY As String = "HKEY_CURRENT_USER\Monitor_MIDALIO"
-    Public Const CONNECTION As String = "server=127.0.0.1;port=3306;user id=root;database=midalio;charset=utf8"
+    Public Const CONNECTION As String = "server=127.0.0.1;port=3306;user id=desktop;password=DB_PASSWORD_PLACEHOLDER;database=midalio;charset=utf8"
 
     <STAThread>
     Function Main(args As String()) As Integer
@@ -35,6 +35,10 @@ Module Program
         Run("job 3: the login language relabels the dialog, is kept and sets the link", AddressOf LoginTests.LanguageRelabelsAndIsKept)
         Run("job 2: sign-in opens the account's objects, events and rights", AddressOf LoginTests.SignInShowsTheAccount)
         Run("job 2: a user with fewer rights sees fewer buttons", AddressOf LoginTests.RightsHideButtons)
+        Run("job 4: the events tab's filters change the rows as their rules say", AddressOf EventTests.FiltersChangeTheRows)
+        Run("job 5: a time cell lists the event's sensors, coloured", AddressOf EventTests.TimeCellShowsSensors)
+        Run("job 6: an object cell lists the object's fields", AddressOf EventTests.ObjectCellShowsFields)
+        Run("job 7: a text cell creates a work order, only with the right", AddressOf EventTests.TextCellCreatesWorkOrder)
         Run("job 20: the map page gets the event's marker, placemark and route", AddressOf MapChartTests.MapShowsTheEvent)
         Run("jobs 11, 12: a sensor report row opens the chart, which saves a PNG", AddressOf MapChartTests.ChartWindowShowsTheSensor)
         Run("job 2: a wrong password, user or account ends the program with a message", AddressOf LoginTests.WrongSignInEnds)
