@@ -13,6 +13,14 @@ Partial Public Class Form_main
 
     Private Const MIN_DVIZHENIE_LEN As Integer = 10
 
+    ''' <summary>
+    ''' Writes a cell only when its value differs, so a CellValueChanged handler that writes into
+    ''' the row it handles ends also where every write raises CellValueChanged again (Mono).
+    ''' </summary>
+    Private Sub set_cell(cell As DataGridViewCell, value As Object)
+        If Not Equals(cell.Value, value) Then cell.Value = value
+    End Sub
+
     Private Sub Button_color_save_Click(sender As Object, e As EventArgs) Handles Button_color_save.Click
         ' The catch swallows every error, so elem_anable always runs. On a failed Update no
         ' message is shown, the reload is skipped and the grid keeps its unsaved edits.
@@ -42,7 +50,7 @@ Partial Public Class Form_main
         Try
             ' The row comes from the first selected cell, not from e.RowIndex. With no selected
             ' cell, Item(0) throws and the change is not marked.
-            DataGridView_text_color(4, DataGridView_text_color.SelectedCells.Item(0).RowIndex).Value = account_id
+            set_cell(DataGridView_text_color(4, DataGridView_text_color.SelectedCells.Item(0).RowIndex), account_id)
             ' color_attention on a save button marks unsaved edits for that table.
             Button_color_save.BackColor = color_attention
         Catch ex As Exception
@@ -100,7 +108,7 @@ Partial Public Class Form_main
 
     Private Sub DataGridView_notification_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView_notification.CellValueChanged
         Try
-            DataGridView_notification(4, DataGridView_notification.SelectedCells.Item(0).RowIndex).Value = account_id
+            set_cell(DataGridView_notification(4, DataGridView_notification.SelectedCells.Item(0).RowIndex), account_id)
             Button_notification_save.BackColor = color_attention
             ' Switching column 9 on warns that SMS is paid: one block is up to 160 Latin or 70
             ' Cyrillic characters, and longer texts cost price_per_sms per block.
@@ -153,7 +161,7 @@ Partial Public Class Form_main
 
     Private Sub DataGridView_autoreplace_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView_autoreplace.CellValueChanged
         Try
-            DataGridView_autoreplace(4, DataGridView_autoreplace.SelectedCells.Item(0).RowIndex).Value = account_id
+            set_cell(DataGridView_autoreplace(4, DataGridView_autoreplace.SelectedCells.Item(0).RowIndex), account_id)
             Button_autoreplace_save.BackColor = color_attention
         Catch ex As Exception
 
@@ -188,8 +196,8 @@ Partial Public Class Form_main
         Try
             ' Non-admins have the owner column overwritten with their own user name. Admins keep
             ' whatever was entered.
-            If Not user_profile.admin Then DataGridView_objects_data(USER_COL, DataGridView_objects_data.SelectedCells.Item(0).RowIndex).Value = account_user
-            DataGridView_objects_data(ACCOUNT_ID_COL, DataGridView_objects_data.SelectedCells.Item(0).RowIndex).Value = account_id
+            If Not user_profile.admin Then set_cell(DataGridView_objects_data(USER_COL, DataGridView_objects_data.SelectedCells.Item(0).RowIndex), account_user)
+            set_cell(DataGridView_objects_data(ACCOUNT_ID_COL, DataGridView_objects_data.SelectedCells.Item(0).RowIndex), account_id)
             Button_object_save.BackColor = color_attention
         Catch ex As Exception
 
@@ -206,7 +214,7 @@ Partial Public Class Form_main
 
     Private Sub DataGridView_admin_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView_admin.CellValueChanged
         Try
-            DataGridView_admin(MIN_DVIZHENIE_LEN, DataGridView_admin.SelectedCells.Item(0).RowIndex).Value = account_id
+            set_cell(DataGridView_admin(MIN_DVIZHENIE_LEN, DataGridView_admin.SelectedCells.Item(0).RowIndex), account_id)
             Button_admin_save.BackColor = color_attention
         Catch ex As Exception
 
@@ -223,12 +231,12 @@ Partial Public Class Form_main
 
     Private Sub DataGridView_nariad_data_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView_nariad_data.CellValueChanged
         Try
-            DataGridView_nariad_data(9, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex).Value = account_id
-            ' When column 3 is true, column 4 gets the current time and column 7 gets the user.
-            ' This repeats on every later edit of the row.
-            If DataGridView_nariad_data(3, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex).Value Then
+            set_cell(DataGridView_nariad_data(9, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex), account_id)
+            ' When column 3 is true and the order has no close time yet, column 4 gets the current
+            ' time and column 7 gets the user, once.
+            If DataGridView_nariad_data(3, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex).Value AndAlso IsDBNull(DataGridView_nariad_data(4, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex).Value) Then
                 DataGridView_nariad_data(4, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex).Value = Now
-                DataGridView_nariad_data(7, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex).Value = account_user
+                set_cell(DataGridView_nariad_data(7, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex), account_user)
             End If
             Button_nariad_save.BackColor = color_attention
         Catch ex As Exception
@@ -241,10 +249,10 @@ Partial Public Class Form_main
             ' RowsAdded also fires while a reload binds rows. nariad_refresh keeps loaded rows
             ' from being stamped as new and from marking the table.
             If Not nariad_refresh Then
-                DataGridView_nariad_data(9, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex).Value = account_id
+                set_cell(DataGridView_nariad_data(9, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex), account_id)
                 ' A new work order records its creator in column 6, separate from the completing
                 ' user in column 7.
-                DataGridView_nariad_data(6, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex).Value = account_user
+                set_cell(DataGridView_nariad_data(6, DataGridView_nariad_data.SelectedCells.Item(0).RowIndex), account_user)
                 Button_nariad_save.BackColor = color_attention
             End If
 

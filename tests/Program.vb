@@ -39,6 +39,11 @@ Module Program
         Run("job 5: a time cell lists the event's sensors, coloured", AddressOf EventTests.TimeCellShowsSensors)
         Run("job 6: an object cell lists the object's fields", AddressOf EventTests.ObjectCellShowsFields)
         Run("job 7: a text cell creates a work order, only with the right", AddressOf EventTests.TextCellCreatesWorkOrder)
+        Run("job 8: an object edit and its colour are saved", AddressOf EditTests.ObjectsAreSaved)
+        Run("job 9: a closed work order is stamped once and saved", AddressOf EditTests.WorkOrderIsClosedOnce)
+        Run("job 13: a notification is added from the object's sources and edited", AddressOf EditTests.NotificationIsAdded)
+        Run("jobs 15, 16: an admin saves users, colour rules and text rules", AddressOf EditTests.AdminSavesUsersColoursAndTexts)
+        Run("jobs 8, 13, 15, 16: without a right its save is hidden; a user's objects are stamped", AddressOf EditTests.RightsLimitTheSaves)
         Run("job 20: the map page gets the event's marker, placemark and route", AddressOf MapChartTests.MapShowsTheEvent)
         Run("jobs 11, 12: a sensor report row opens the chart, which saves a PNG", AddressOf MapChartTests.ChartWindowShowsTheSensor)
         Run("job 2: a wrong password, user or account ends the program with a message", AddressOf LoginTests.WrongSignInEnds)
@@ -120,8 +125,8 @@ Module Program
                 Messages.Add(text)
                 f.DialogResult = Answer
             ElseIf f.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm" AndAlso f.Visible Then
-                ' A file dialog is accepted with the name the program proposes.
-                Buttons(f).First(Function(b) b.Text = "Save").PerformClick()
+                ' A file or colour dialog is accepted as the program proposes it.
+                Buttons(f).First(Function(b) b.Text = "Save" OrElse b.Text = "OK").PerformClick()
             ElseIf TypeOf f Is LoginForm1 AndAlso f.Modal AndAlso f.Visible Then
                 OnLogin?.Invoke(DirectCast(f, LoginForm1))
                 DirectCast(f, LoginForm1).OK.PerformClick()

@@ -1,0 +1,110 @@
+Module EditTests
+    ''' <summary>Edits a cell as a user would: selects it, sets its value and leaves the row.</summary>
+    Sub EditCell(grid As DataGridView, column As Integer, row As Integer, value As Object)
+        grid.CurrentCell = grid(column, row)
+        grid(column, row).Value = value
+        grid.BindingContext(grid.DataSource).EndCurrentEdit()
+    End Sub
+
+    Sub ObjectsAreSaved()
+        Dim main = SignIn("demo", "demo", "admin", "admin")
+        Try
+            main.TabControl1.SelectedIndex = 1
+            Dim grid = main.DataGridView_objects_data
+            Dim car = RowOf(grid, 1, "Car 2")
+            EditCell(grid, 2, car, "Van 2")
+            Check(main.Button_object_save.BackColor = main.color_attention, "the edit marks the save button")
+            ClickCell(grid, 9, car)
+            Check(grid(9, car).Value.ToString() = Color.Black.ToArgb().ToString("X"), "the colour picker stores the colour: " & grid(9, car).Value.ToString())
+            main.Button_object_save.PerformClick()
+            Check(Messages.Contains("Changes saved"), "saved")
+            Check(Sql("SELECT concat(description, ' ', color) FROM objects WHERE name='Car 2'").ToString() = "Van 2 FF000000", "the row in the database")
+            Check(main.Button_object_save.BackColor = main.button_color, "the save button is back to normal")
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    Sub WorkOrderIsClosedOnce()
+        Sql("INSERT INTO patrols (open_time, object_name, open_notes, open_user, account_id) VALUES ('2026-12-01 10:00:00', 'Car 1', 'to close', 'admin', 1)")
+        Dim main = SignIn("demo", "demo", "admin", "admin")
+        Try
+            ShowDay(main)
+            main.TabControl1.SelectedIndex = 2
+            Dim grid = main.DataGridView_nariad_data
+            Dim order = RowOf(grid, 2, "to close")
+            EditCell(grid, 3, order, True)
+            Check(grid(7, order).Value.ToString() = "admin" AndAlso TypeOf grid(4, order).Value Is Date, "close time and user stamped")
+            main.Button_nariad_save.PerformClick()
+            Check(Sql("SELECT concat(is_closed, close_user, close_time IS NOT NULL) FROM patrols WHERE open_notes='to close'").ToString() = "1admin1", "closed in the database")
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    Sub NotificationIsAdded()
+        Dim before = CInt(Sql("SELECT count(*) FROM notification"))
+        Dim main = SignIn("demo", "demo", "admin", "admin")
+        Try
+            ShowDay(main)
+            main.TabControl1.SelectedIndex = 4
+            main.ComboBox_notification_object.SelectedItem = "Car 1"
+            Dim sources = main.ComboBox_notification_sensor.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
+            Check(sources.SequenceEqual({"Select the source warning", "Connection control, minutes", "Events based on text filter", "Zone 1", "Temperature"}), "sources: " & String.Join(",", sources))
+            main.ComboBox_notification_sensor.SelectedItem = "Temperature"
+            main.Button_add_notification.PerformClick()
+            Check(Sql("SELECT concat(name, device_code, sensor, sensor_id) FROM notification ORDER BY id DESC LIMIT 1").ToString() = "Car 1D001Temperature3", "the rule inserted")
+            Check(Rows(main.DataGridView_notification).Count = before + 1, "listed")
+            EditCell(main.DataGridView_notification, 2, 0, "30")
+            main.Button_notification_save.PerformClick()
+            Check(Sql("SELECT target_value FROM notification ORDER BY id DESC LIMIT 1").ToString() = "30", "the edit saved")
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    Sub AdminSavesUsersColoursAndTexts()
+        Dim main = SignIn("demo", "demo", "admin", "admin")
+        Try
+            main.TabControl1.SelectedIndex = 6
+            Dim users = main.DataGridView_admin
+            Check(Rows(users).First(Function(r) r.Cells(0).Value.ToString() = "admin").DefaultCellStyle.BackColor = Color.Yellow, "admin rows marked")
+            EditCell(users, 6, RowOf(users, 0, "operator"), True)
+            main.Button_admin_save.PerformClick()
+            Check(CBool(Sql("SELECT export FROM users WHERE user='operator'")), "the user's right saved")
+            main.TabControl1.SelectedIndex = 7
+            EditCell(main.DataGridView_text_color, 1, 0, "Armed")
+            main.Button_color_save.PerformClick()
+            Check(Sql("SELECT text FROM event_text_color WHERE account_id=1").ToString() = "Armed", "the colour rule saved")
+            EditCell(main.DataGridView_text_color, 1, 0, "Alarm")
+            main.Button_color_save.PerformClick()
+            main.TabControl1.SelectedIndex = 8
+            EditCell(main.DataGridView_autoreplace, 2, 0, "Seen")
+            main.Button_autoreplace_save.PerformClick()
+            Check(Sql("SELECT autoreplace FROM event_text_replace WHERE account_id=1").ToString() = "Seen", "the text rule saved")
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    Sub RightsLimitTheSaves()
+        Dim main = SignIn("demo", "demo", "operator", "op")
+        Try
+            main.TabControl1.SelectedIndex = 6
+            Check(Not main.Button_admin_save.Visible AndAlso Not main.DataGridView_admin.Visible, "no users for a non-admin")
+            main.TabControl1.SelectedIndex = 7
+            Check(Not main.Button_color_save.Visible, "no colour save")
+            main.TabControl1.SelectedIndex = 4
+            Check(Not main.Button_notification_save.Visible AndAlso Not main.Button_add_notification.Visible, "no notification save")
+            ' A non-admin's object edit is stamped with the user and saved.
+            main.TabControl1.SelectedIndex = 1
+            Dim grid = main.DataGridView_objects_data
+            Check(Rows(grid).Count = 1, "only the user's own object")
+            EditCell(grid, 6, 0, "seen by operator")
+            main.Button_object_save.PerformClick()
+            Check(Sql("SELECT concat(notes, '/', user) FROM objects WHERE name='Car 1'").ToString() = "seen by operator/operator", "stamped and saved")
+        Finally
+            main.Close()
+        End Try
+    End Sub
+End Module
