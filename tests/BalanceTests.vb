@@ -37,7 +37,7 @@ Module BalanceTests
             main.TabControl1.SelectedIndex = 10
             Check(Rows(main.DataGridView_accounts).Count = 3, "all accounts")
             Dim summary = Rows(main.DataGridView_device_account).First(Function(r) r.Cells(0).Value.ToString() = "demo")
-            Check(summary.Cells(1).Value.ToString() = "2" AndAlso summary.Cells(2).Value.ToString() = "1" AndAlso CDbl(summary.Cells(3).Value) = 120, "demo's devices, online devices and balance")
+            Check(summary.Cells(1).Value.ToString() = "3" AndAlso summary.Cells(2).Value.ToString() = "1" AndAlso CDbl(summary.Cells(3).Value) = 120, "demo's devices, online devices and balance")
             main.TabControl1.SelectedIndex = 11
             main.Button_add_sum.PerformClick()
             Check(Messages.Contains("Select account!!!"), "no account chosen")

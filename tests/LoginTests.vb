@@ -24,7 +24,7 @@ Module LoginTests
         Try
             Check(main.Visible, "the main window is open")
             Dim objects = main.ComboBox_object.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
-            Check(objects.SequenceEqual({"All group objects", "Car 1", "Car 2"}), "object list: " & String.Join(",", objects))
+            Check(objects.SequenceEqual({"All group objects", "Car 1", "Car 2", "Tracker"}), "object list: " & String.Join(",", objects))
             ShowDay(main)
             Dim names = Rows(main.DataGridView_collected_data).Select(Function(r) r.Cells(1).Value.ToString()).ToList()
             Check(names.Count = 7 AndAlso names.All(Function(n) n = "Car 1" Or n = "Car 2"), "events of the day: " & String.Join(",", names))
