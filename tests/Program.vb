@@ -47,6 +47,8 @@ Module Program
         Run("job 10: the mileage report by speed band", AddressOf ReportTests.MileageBySpeedBand)
         Run("jobs 10, 11: the parking and motion report, and its place on the map", AddressOf ReportTests.ParkingAndMotion)
         Run("job 10: the sensor report's list, messages and figures", AddressOf ReportTests.SensorReportNeedsObjectAndSensor)
+        Run("job 14: the export writes a sheet per ticked box with the grids' headers and values", AddressOf ExportTests.SheetsFollowTheTickedBoxes)
+        Run("job 14: the supervisor's export is the financial report", AddressOf ExportTests.SupervisorGetsTheFinancialSheet)
         Run("jobs 17, 23: the balance history, the daily balance, top-up and the amount box", AddressOf BalanceTests.BalanceAndTopUp)
         Run("job 18: the supervisor's accounts, summary and sums within the credit", AddressOf BalanceTests.SupervisorAppliesSums)
         Run("job 19: the financial report of the period", AddressOf BalanceTests.FinancialReport)

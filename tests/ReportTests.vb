@@ -1,5 +1,5 @@
 Module ReportTests
-    Function Report(main As Form_main, type As Integer, day As Integer, objectName As String) As List(Of String())
+    Public Function Report(main As Form_main, type As Integer, day As Integer, objectName As String) As List(Of String())
         main.DateTimePicker_from.Value = New Date(2026, 12, day)
         main.DateTimePicker_to.Value = New Date(2026, 12, day, 23, 59, 59)
         main.TabControl1.SelectedIndex = 3
