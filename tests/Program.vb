@@ -26,9 +26,13 @@ Module Program
         AddHandler watcher.Tick, AddressOf AnswerDialogs
         watcher.Start()
         ' A child run: sign in as asked, in a process of its own, for the paths that end it.
-        If args.Length = 5 AndAlso args(0) = "--sign-in" Then
-            SignIn(args(1), args(2), args(3), args(4))
+        If args.Length >= 5 AndAlso args(0) = "--sign-in" Then
+            Dim signedIn = SignIn(args(1), args(2), args(3), args(4))
             Console.WriteLine("signed in")
+            If args.Length = 6 AndAlso args(5) = "--exit" Then
+                signedIn.menu_exit.PerformClick()
+                Console.WriteLine("still running")
+            End If
             Return 0
         End If
 
@@ -54,6 +58,9 @@ Module Program
         Run("job 19: the financial report of the period", AddressOf BalanceTests.FinancialReport)
         Run("job 20: the map page gets the event's marker, placemark and route", AddressOf MapChartTests.MapShowsTheEvent)
         Run("jobs 11, 12: a sensor report row opens the chart, which saves a PNG", AddressOf MapChartTests.ChartWindowShowsTheSensor)
+        Run("job 21: the language relabels the window and is kept", AddressOf LanguageTests.LanguageRelabelsAndIsKept)
+        Run("job 22: menus open their tabs, help, about and exit", AddressOf LanguageTests.MenusOpenTheirTabs)
+        Run("job 24: the public calls", AddressOf LanguageTests.PublicCalls)
         Run("job 2: a wrong password, user or account ends the program with a message", AddressOf LoginTests.WrongSignInEnds)
 
         Console.WriteLine($"{Passed} passed, {Failed} failed")
