@@ -14,11 +14,19 @@ Partial Public Class Form_main
     Private Const MIN_DVIZHENIE_LEN As Integer = 10
 
     ''' <summary>
-    ''' Writes a cell only when its value differs, so a CellValueChanged handler that writes into
-    ''' the row it handles ends also where every write raises CellValueChanged again (Mono).
+    ''' Writes a cell only when its value differs, and not from inside another such write, so a
+    ''' CellValueChanged handler that writes into the row it handles ends also where every write
+    ''' raises CellValueChanged again (Mono).
     ''' </summary>
     Private Sub set_cell(cell As DataGridViewCell, value As Object)
-        If Not Equals(cell.Value, value) Then cell.Value = value
+        Static writing As Boolean
+        If writing OrElse Equals(cell.Value, value) Then Return
+        writing = True
+        Try
+            cell.Value = value
+        Finally
+            writing = False
+        End Try
     End Sub
 
     Private Sub Button_color_save_Click(sender As Object, e As EventArgs) Handles Button_color_save.Click
