@@ -79,7 +79,7 @@ CREATE TABLE events_details (
   id INT AUTO_INCREMENT PRIMARY KEY,
   event_id INT NOT NULL,
   sensor_id INT NOT NULL,
-  data_value VARCHAR(100) NOT NULL DEFAULT '',
+  data_value DOUBLE NOT NULL DEFAULT 0,
   insert_date DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
   KEY (event_id)
 );
@@ -92,9 +92,9 @@ CREATE TABLE sensors (sensor_id INT PRIMARY KEY, sensor VARCHAR(255) NOT NULL);
 CREATE TABLE sensors_ua (sensor_id INT PRIMARY KEY, sensor VARCHAR(255) NOT NULL);
 CREATE TABLE sensors_en (sensor_id INT PRIMARY KEY, sensor VARCHAR(255) NOT NULL);
 
-CREATE TABLE sensors_details (id INT AUTO_INCREMENT PRIMARY KEY, sensor_id INT NOT NULL, data_value VARCHAR(100) NOT NULL, text VARCHAR(255));
-CREATE TABLE sensors_details_ua (id INT AUTO_INCREMENT PRIMARY KEY, sensor_id INT NOT NULL, data_value VARCHAR(100) NOT NULL, text VARCHAR(255));
-CREATE TABLE sensors_details_en (id INT AUTO_INCREMENT PRIMARY KEY, sensor_id INT NOT NULL, data_value VARCHAR(100) NOT NULL, text VARCHAR(255));
+CREATE TABLE sensors_details (id INT AUTO_INCREMENT PRIMARY KEY, sensor_id INT NOT NULL, data_value DOUBLE NOT NULL, text VARCHAR(255));
+CREATE TABLE sensors_details_ua (id INT AUTO_INCREMENT PRIMARY KEY, sensor_id INT NOT NULL, data_value DOUBLE NOT NULL, text VARCHAR(255));
+CREATE TABLE sensors_details_en (id INT AUTO_INCREMENT PRIMARY KEY, sensor_id INT NOT NULL, data_value DOUBLE NOT NULL, text VARCHAR(255));
 
 CREATE TABLE patrols (
   patrol_id INT AUTO_INCREMENT PRIMARY KEY,

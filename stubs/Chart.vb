@@ -97,6 +97,11 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
         Public ReadOnly Property Series As New SeriesCollection
         Private _dataSource As Object
 
+        Public Sub New()
+            ' A resize repaints the whole chart, not only the uncovered part.
+            ResizeRedraw = True
+        End Sub
+
         Public Property DataSource As Object
             Get
                 Return _dataSource

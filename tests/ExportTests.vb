@@ -41,7 +41,7 @@ Module ExportTests
                 Check(written.Count = Rows(sheet.Item2).Count + 1, sheet.Item1 & " rows")
                 Check(written(1)(0) = sheet.Item2(0, 0).Value.ToString() AndAlso written.Last()(1) = sheet.Item2(1, Rows(sheet.Item2).Count - 1).Value.ToString(), sheet.Item1 & " values")
             Next
-            Check(book("Report")(1).Take(4).SequenceEqual({"Temperature", "20.5", "21.75", "23"}), "the report's figures")
+            Check(book("Report")(1).Take(4).SequenceEqual({"Temperature", "9.5", "19", "23"}), "the report's figures")
             main.CheckBox_export_event.Checked = False
             main.CheckBox_export_graph.Checked = False
             Check(Export(main).Keys.SequenceEqual({"Report", "Balance"}), "only the ticked boxes")

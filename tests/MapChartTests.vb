@@ -62,7 +62,7 @@ Module MapChartTests
             Dim chart = Forms.Form_sensor_detals
             Check(chart.Visible AndAlso chart.Text = "Graph", "the chart window opens with the English caption")
             Dim points = chart.Chart1.PointsOf(chart.Chart1.Series("Temperature"))
-            Check(points.Select(Function(p) p.Y).SequenceEqual({20.5F, 21.5F, 23.0F, 22.0F}), "values over time: " & String.Join(",", points.Select(Function(p) p.Y)))
+            Check(points.Select(Function(p) p.Y).SequenceEqual({9.5F, 21.5F, 23.0F, 22.0F}), "values over time: " & String.Join(",", points.Select(Function(p) p.Y)))
             Check(Rows(chart.DataGridView_sensor_detals).Count = 4, "hidden grid rows")
             For Each old In Directory.GetFiles(Application.StartupPath, "Graph_*")
                 File.Delete(old)

@@ -53,7 +53,7 @@ Module ReportTests
             Check(Messages.Contains("Select one sensor!"), "no sensor chosen")
             main.ComboBox_report_sensor.SelectedItem = "Temperature"
             rows = Report(main, 2, 1, "Car 1")
-            Check(rows.Count = 1 AndAlso rows(0).Take(4).SequenceEqual({"Temperature", "20.5", "21.75", "23"}), "min, average, max: " & String.Join(" | ", rows(0)))
+            Check(rows.Count = 1 AndAlso rows(0).Take(4).SequenceEqual({"Temperature", "9.5", "19", "23"}), "min, average, max: " & String.Join(" | ", rows(0)))
         Finally
             main.Close()
         End Try
