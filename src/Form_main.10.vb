@@ -566,7 +566,7 @@ Partial Public Class Form_main
                         ' from that reading to the time the report is generated.
                         If record_time.Equals("") Then
 
-                            record_time = Format(Now(), "dd.MM.yyyy HH:mm:ss")
+                            record_time = Now().ToString
 
                         End If
 
@@ -810,13 +810,14 @@ Partial Public Class Form_main
             End If
 
         Catch ex As Exception
-            ' Any failure ends the report silently, with the rows added so far kept. The reader is
-            ' closed so the shared connection can run the next query.
+            ' Any failure ends the report with its message, with the rows added so far kept. The
+            ' reader is closed so the shared connection can run the next query.
             If drd IsNot Nothing Then
 
                 drd.Close()
 
             End If
+            MsgBox(ex.Message)
         End Try
 
         ' This is a separate Try so that re-enabling runs even after a failure. Errors here are

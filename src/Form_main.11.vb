@@ -66,7 +66,8 @@ Partial Public Class Form_main
 
     ''' <summary>
     ''' Offers a default file name built from the current time, then writes the export and opens the
-    ''' file with its associated application. All errors are swallowed.
+    ''' file with its associated application. ExportToExcel shows its own errors; the others are
+    ''' swallowed.
     ''' </summary>
     Private Sub Button_export_to_exel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_export_to_exel.Click
         Dim sff As String
@@ -117,6 +118,8 @@ Partial Public Class Form_main
     Private Sub ExportToExcel()
         Dim fstream As StreamWriter
         Dim cnt, i As Integer
+        ' Texts are escaped, so an &, < or > in a header or value keeps the XML well formed.
+        Dim xml_text As Func(Of Object, String) = Function(v) System.Security.SecurityElement.Escape(Convert.ToString(v))
         Try
             fstream = New StreamWriter(FlNm, False)
             fstream.WriteLine("<?xml version=""1.0""?>")
@@ -161,7 +164,7 @@ Partial Public Class Form_main
                     fstream.WriteLine("            <Row ss:StyleID=""ksg"">")
                     For cnt = 0 To DataGridView_collected_data.Columns.Count - 1
                         fstream.WriteLine("            <Cell ss:StyleID=""hdr"">")
-                        fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", DataGridView_collected_data.Columns(cnt).HeaderText)
+                        fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", xml_text(DataGridView_collected_data.Columns(cnt).HeaderText))
                         fstream.WriteLine("            </Cell>")
                     Next
                     fstream.WriteLine("            </Row>")
@@ -174,7 +177,7 @@ Partial Public Class Form_main
                             fstream.WriteLine("        <Row ss:StyleID=""ksg"" ss:utoFitHeight =""0"">")
                             For i = 0 To DataGridView_collected_data.Columns.Count - 1
                                 fstream.WriteLine("        <Cell ss:StyleID=""isi"">")
-                                fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", DataGridView_collected_data(i, rw.Index).Value)
+                                fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", xml_text(DataGridView_collected_data(i, rw.Index).Value))
                                 fstream.WriteLine("        </Cell>")
                             Next
                             fstream.WriteLine("        </Row>")
@@ -190,7 +193,7 @@ Partial Public Class Form_main
                     fstream.WriteLine("            <Row ss:StyleID=""ksg"">")
                     For cnt = 0 To DataGridView_report.Columns.Count - 1
                         fstream.WriteLine("            <Cell ss:StyleID=""hdr"">")
-                        fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", DataGridView_report.Columns(cnt).HeaderText)
+                        fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", xml_text(DataGridView_report.Columns(cnt).HeaderText))
                         fstream.WriteLine("            </Cell>")
                     Next
                     fstream.WriteLine("            </Row>")
@@ -200,7 +203,7 @@ Partial Public Class Form_main
                             For i = 0 To DataGridView_report.Columns.Count - 1
                                 Application.DoEvents()
                                 fstream.WriteLine("        <Cell ss:StyleID=""isi"">")
-                                fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", DataGridView_report(i, rw.Index).Value)
+                                fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", xml_text(DataGridView_report(i, rw.Index).Value))
                                 fstream.WriteLine("        </Cell>")
                             Next
                             fstream.WriteLine("        </Row>")
@@ -218,7 +221,7 @@ Partial Public Class Form_main
                     ' This sheet reads from the grid on Form_sensor_detals, not from this form.
                     For cnt = 0 To Form_sensor_detals.DataGridView_sensor_detals.Columns.Count - 1
                         fstream.WriteLine("            <Cell ss:StyleID=""hdr"">")
-                        fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", Form_sensor_detals.DataGridView_sensor_detals.Columns(cnt).HeaderText)
+                        fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", xml_text(Form_sensor_detals.DataGridView_sensor_detals.Columns(cnt).HeaderText))
                         fstream.WriteLine("            </Cell>")
                     Next
                     fstream.WriteLine("            </Row>")
@@ -228,7 +231,7 @@ Partial Public Class Form_main
                             For i = 0 To Form_sensor_detals.DataGridView_sensor_detals.Columns.Count - 1
                                 Application.DoEvents()
                                 fstream.WriteLine("        <Cell ss:StyleID=""isi"">")
-                                fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", Form_sensor_detals.DataGridView_sensor_detals(i, rw.Index).Value)
+                                fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", xml_text(Form_sensor_detals.DataGridView_sensor_detals(i, rw.Index).Value))
                                 fstream.WriteLine("        </Cell>")
                             Next
                             fstream.WriteLine("        </Row>")
@@ -244,7 +247,7 @@ Partial Public Class Form_main
                     fstream.WriteLine("            <Row ss:StyleID=""ksg"">")
                     For cnt = 0 To DataGridView_balance.Columns.Count - 1
                         fstream.WriteLine("            <Cell ss:StyleID=""hdr"">")
-                        fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", DataGridView_balance.Columns(cnt).HeaderText)
+                        fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", xml_text(DataGridView_balance.Columns(cnt).HeaderText))
                         fstream.WriteLine("            </Cell>")
                     Next
                     fstream.WriteLine("            </Row>")
@@ -254,7 +257,7 @@ Partial Public Class Form_main
                             For i = 0 To DataGridView_balance.Columns.Count - 1
                                 Application.DoEvents()
                                 fstream.WriteLine("        <Cell ss:StyleID=""isi"">")
-                                fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", DataGridView_balance(i, rw.Index).Value)
+                                fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", xml_text(DataGridView_balance(i, rw.Index).Value))
                                 fstream.WriteLine("        </Cell>")
                             Next
                             fstream.WriteLine("        </Row>")
@@ -269,14 +272,14 @@ Partial Public Class Form_main
                 fstream.WriteLine("            <Row ss:StyleID=""ksg"">")
                 fstream.WriteLine("            <Cell ss:StyleID=""hdr"">")
                 ' The first row holds the detail label as a title, above the column headers.
-                fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", Label_detail.Text)
+                fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", xml_text(Label_detail.Text))
                 fstream.WriteLine("            </Cell>")
                 fstream.WriteLine("            </Row>")
 
                 fstream.WriteLine("            <Row ss:StyleID=""ksg"">")
                 For cnt = 0 To DataGridView_object_detail.Columns.Count - 1
                     fstream.WriteLine("            <Cell ss:StyleID=""hdr"">")
-                    fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", DataGridView_object_detail.Columns(cnt).HeaderText)
+                    fstream.WriteLine("                <Data ss:Type=""String"">{0}</Data>", xml_text(DataGridView_object_detail.Columns(cnt).HeaderText))
                     fstream.WriteLine("            </Cell>")
                 Next
                 fstream.WriteLine("            </Row>")
@@ -286,7 +289,7 @@ Partial Public Class Form_main
                         For i = 0 To DataGridView_object_detail.Columns.Count - 1
                             Application.DoEvents()
                             fstream.WriteLine("        <Cell ss:StyleID=""isi"">")
-                            fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", DataGridView_object_detail(i, rw.Index).Value)
+                            fstream.WriteLine("            <Data ss:Type=""String"">{0}</Data>", xml_text(DataGridView_object_detail(i, rw.Index).Value))
                             fstream.WriteLine("        </Cell>")
                         Next
                         fstream.WriteLine("        </Row>")
@@ -301,6 +304,8 @@ Partial Public Class Form_main
             fstream.Close()
             fstream = Nothing
         Catch ex As Exception
+            If fstream IsNot Nothing Then fstream.Close()
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -531,6 +536,8 @@ Partial Public Class Form_main
                 End If
             End If
         Catch ex As Exception
+            If mysql_rdr IsNot Nothing Then mysql_rdr.Close()
+            MsgBox(ex.Message)
         End Try
         elem_anable()
     End Sub

@@ -16,6 +16,11 @@ Partial Public Class Form_main
         Dim command = New MySql.Data.MySqlClient.MySqlCommand
         Dim account_id_real As String = ""
         Dim found As Boolean = False
+        ' The new account and its first user get random passwords, told to the supervisor below.
+        Dim secret(11) As Byte
+        System.Security.Cryptography.RandomNumberGenerator.Create().GetBytes(secret)
+        Dim account_password As String = Convert.ToBase64String(secret, 0, 6)
+        Dim user_password As String = Convert.ToBase64String(secret, 6, 6)
 
         elem_disable()
         Try
@@ -23,7 +28,7 @@ Partial Public Class Form_main
                 command.Connection = conn
                 command.CommandText = "INSERT INTO `accounts` (`account`, `account_password`) VALUES (@account, @account_password);"
                 command.Parameters.AddWithValue("@account", TextBox_account.Text.ToString)
-                command.Parameters.AddWithValue("@account_password", TextBox_account.Text.ToString)
+                command.Parameters.AddWithValue("@account_password", account_password)
                 command.ExecuteNonQuery()
 
                 load_account_data()
@@ -44,14 +49,15 @@ Partial Public Class Form_main
                     ' добавление данных для нового аккаунта (первоначальный пользователь и настройки)
                     command.Parameters.Clear()
                     command.Parameters.AddWithValue("@account_id", account_id_real)
-                    command.CommandText = "INSERT INTO `users` (`user`, `user_password`, `account_id`) VALUES ('admin','admin', @account_id);"
+                    command.Parameters.AddWithValue("@user_password", user_password)
+                    command.CommandText = "INSERT INTO `users` (`user`, `user_password`, `account_id`) VALUES ('admin', @user_password, @account_id);"
                     command.ExecuteNonQuery()
                     command.CommandText = "INSERT INTO `history_changes_balance` (`amount`, `balance_before`, `balance_after`, `type`, `account_id`) VALUES ('30','0','30','Бонус', @account_id);"
                     command.ExecuteNonQuery()
 
-                    If gui_lang = "UA" Then MsgBox("Додано новий обліковий запис """ + TextBox_account.Text.ToString + """.")
-                    If gui_lang = "RU" Then MsgBox("Добавлена новая учетная запись """ + TextBox_account.Text.ToString + """.")
-                    If gui_lang = "EN" Then MsgBox("Added a new account """ + TextBox_account.Text.ToString + """.")
+                    If gui_lang = "UA" Then MsgBox("Додано новий обліковий запис """ + TextBox_account.Text.ToString + """, пароль " + account_password + ", користувач admin, пароль " + user_password + ".")
+                    If gui_lang = "RU" Then MsgBox("Добавлена новая учетная запись """ + TextBox_account.Text.ToString + """, пароль " + account_password + ", пользователь admin, пароль " + user_password + ".")
+                    If gui_lang = "EN" Then MsgBox("Added a new account """ + TextBox_account.Text.ToString + """, password " + account_password + ", user admin, password " + user_password + ".")
 
                 End If
                 load_account_data()
@@ -62,7 +68,7 @@ Partial Public Class Form_main
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         elem_anable()
     End Sub
@@ -150,7 +156,7 @@ Partial Public Class Form_main
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -189,7 +195,7 @@ Partial Public Class Form_main
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -512,7 +512,7 @@ Partial Public Class Form_main
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 End Class

@@ -80,7 +80,7 @@ Partial Public Class Form_main
             DataGridView_object_detail.Columns(24).HeaderText = "Автоматичне поповнення Гаманець, гр"
             DataGridView_object_detail.Columns(25).HeaderText = "Ручне списання коштів, гр"
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -147,7 +147,7 @@ Partial Public Class Form_main
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 

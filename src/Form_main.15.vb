@@ -30,7 +30,7 @@ Partial Public Class Form_main
             result = 0
 
             Try
-                Dim rk As RegistryKey = Registry.LocalMachine.OpenSubKey(InternetExplorerRootKey)
+                Using rk As RegistryKey = Registry.LocalMachine.OpenSubKey(InternetExplorerRootKey)
 
                 If rk IsNot Nothing Then
                     ' svcVersion is tried first, and Version only when svcVersion is absent. If
@@ -44,6 +44,7 @@ Partial Public Class Form_main
                         Integer.TryParse(value.Substring(0, index), result)
                     End If
                 End If
+                End Using
             Catch generatedExceptionName As System.Security.SecurityException
             Catch generatedExceptionName As UnauthorizedAccessException
             Catch
@@ -57,7 +58,7 @@ Partial Public Class Form_main
             val = BrowserEmulationVersion.Default
 
             Try
-                Dim rk As RegistryKey = Registry.CurrentUser.OpenSubKey(BrowserEmulationKey, True)
+                Using rk As RegistryKey = Registry.CurrentUser.OpenSubKey(BrowserEmulationKey, True)
 
                 If rk IsNot Nothing Then
                     ' The registry value is named after the executable's file name, so renaming
@@ -70,6 +71,7 @@ Partial Public Class Form_main
                         val = CType(Convert.ToInt32(value), BrowserEmulationVersion)
                     End If
                 End If
+                End Using
             Catch generatedExceptionName As System.Security.SecurityException
             Catch generatedExceptionName As UnauthorizedAccessException
             Catch
@@ -84,7 +86,7 @@ Partial Public Class Form_main
             Try
                 ' OpenSubKey does not create the key. If the key is absent, nothing is written and
                 ' False is returned.
-                Dim rk As RegistryKey = Registry.CurrentUser.OpenSubKey(BrowserEmulationKey, True)
+                Using rk As RegistryKey = Registry.CurrentUser.OpenSubKey(BrowserEmulationKey, True)
 
                 If rk IsNot Nothing Then
                     Dim program As String = Path.GetFileName(System.Environment.GetCommandLineArgs()(0))
@@ -99,6 +101,7 @@ Partial Public Class Form_main
 
                     processed = True
                 End If
+                End Using
             Catch generatedExceptionName As System.Security.SecurityException
             Catch generatedExceptionName As UnauthorizedAccessException
             End Try

@@ -12,7 +12,7 @@ Partial Public Class Form_main
             command.CommandText = "SELECT user_id, user, user_password, nariad, notification, object, admin, report, export, map, account_id FROM users where account_id=@account_id and user=@user"
             command.Parameters.AddWithValue("@account_id", CStr(account_id))
             command.Parameters.AddWithValue("@user", account_user)
-            Dim table As MySqlDataReader = command.ExecuteReader()
+            Using table As MySqlDataReader = command.ExecuteReader()
             While table.Read()
                 If login Then
                     account_user_id = table.GetValue(0)
@@ -106,8 +106,15 @@ Partial Public Class Form_main
                 End
             End If
 
-            table.Close()
+            End Using
         Catch ex As Exception
+            ' Without the user's row the sign-in cannot be checked, so it ends as a failed one.
+            MsgBox(ex.Message)
+            If login Then
+                If Not conn Is Nothing Then conn.Close()
+                Me.Close()
+                End
+            End If
         End Try
     End Sub
 
@@ -261,6 +268,7 @@ Partial Public Class Form_main
             ComboBox_report_object_device_code_list.SelectedIndex = 0
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -328,7 +336,7 @@ Partial Public Class Form_main
                 Next
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -346,7 +354,7 @@ Partial Public Class Form_main
                         DataGridView_event_detals.Item(1, row1.Index).Style.BackColor = Color.LightPink
                         DataGridView_event_detals.Item(0, row1.Index).Style.BackColor = Color.LightPink
                     End If
-                    If (InStr(DataGridView_event_detals.Item(1, row1.Index).Value.ToString, "ON") Or InStr(DataGridView_event_detals.Item(1, row1.Index).Value.ToString, "ВВІМКНЕНО") Or InStr(DataGridView_event_detals.Item(1, row1.Index).Value.ToString, "ВКЛЮЧЕНО")) Then
+                    If (System.Text.RegularExpressions.Regex.IsMatch(DataGridView_event_detals.Item(1, row1.Index).Value.ToString, "\bON\b") Or InStr(DataGridView_event_detals.Item(1, row1.Index).Value.ToString, "ВВІМКНЕНО") Or InStr(DataGridView_event_detals.Item(1, row1.Index).Value.ToString, "ВКЛЮЧЕНО")) Then
                         DataGridView_event_detals.Item(1, row1.Index).Style.BackColor = Color.LightGreen
                         DataGridView_event_detals.Item(0, row1.Index).Style.BackColor = Color.LightGreen
                     End If
@@ -389,7 +397,7 @@ Partial Public Class Form_main
                 Next
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -226,13 +226,13 @@ Partial Public Class Form_main
 
             ' This assignment replaces the query built above, so this form is what runs.
             If gui_lang = "UA" Then
-                sql_query = "SELECT e.insert_date, o.name, d.value, e.lon, e.lat, e.speed, e.azimut, e.sat_number, e.gps_validity, e.event_id, e.row_data, e.accuracy, e.device_code FROM `events` e, `dictionary_events_ua` d, `objects` o " & sql_query_line_m & sql_query_line1 & sql_query_line3 & sql_query_line6 & " (e.insert_date BETWEEN '" & from_date & "' and '" & to_date & "') and (e.event_code = d.event_code) and (e.device_code=o.device_code) and (o.account_id=" & account_id & ") limit " & COLLECTED_DATA_LIMIT
+                sql_query = "SELECT e.insert_date, o.name, d.value, e.lon, e.lat, e.speed, e.azimut, e.sat_number, e.gps_validity, e.event_id, e.row_data, e.accuracy, e.device_code FROM `events` e, `dictionary_events_ua` d, `objects` o " & sql_query_line_m & sql_query_line1 & sql_query_line3 & sql_query_line6 & " (e.insert_date BETWEEN '" & from_date & "' and '" & to_date & "') and (e.event_code = d.event_code) and (e.device_code=o.device_code) and (o.account_id=" & account_id & ") order by e.insert_date desc, e.event_id desc limit " & COLLECTED_DATA_LIMIT
             End If
             If gui_lang = "RU" Then
-                sql_query = "SELECT e.insert_date, o.name, d.value, e.lon, e.lat, e.speed, e.azimut, e.sat_number, e.gps_validity, e.event_id, e.row_data, e.accuracy, e.device_code FROM `events` e, `dictionary_events` d, `objects` o " & sql_query_line_m & sql_query_line1 & sql_query_line3 & sql_query_line6 & " (e.insert_date BETWEEN '" & from_date & "' and '" & to_date & "') and (e.event_code = d.event_code) and (e.device_code=o.device_code)  and (o.account_id=" & account_id & ") limit " & COLLECTED_DATA_LIMIT
+                sql_query = "SELECT e.insert_date, o.name, d.value, e.lon, e.lat, e.speed, e.azimut, e.sat_number, e.gps_validity, e.event_id, e.row_data, e.accuracy, e.device_code FROM `events` e, `dictionary_events` d, `objects` o " & sql_query_line_m & sql_query_line1 & sql_query_line3 & sql_query_line6 & " (e.insert_date BETWEEN '" & from_date & "' and '" & to_date & "') and (e.event_code = d.event_code) and (e.device_code=o.device_code)  and (o.account_id=" & account_id & ") order by e.insert_date desc, e.event_id desc limit " & COLLECTED_DATA_LIMIT
             End If
             If gui_lang = "EN" Then
-                sql_query = "SELECT e.insert_date, o.name, d.value, e.lon, e.lat, e.speed, e.azimut, e.sat_number, e.gps_validity, e.event_id, e.row_data, e.accuracy, e.device_code FROM `events` e, `dictionary_events_en` d, `objects` o " & sql_query_line_m & sql_query_line1 & sql_query_line3 & sql_query_line6 & " (e.insert_date BETWEEN '" & from_date & "' and '" & to_date & "') and (e.event_code = d.event_code) and (e.device_code=o.device_code)  and (o.account_id=" & account_id & ") limit " & COLLECTED_DATA_LIMIT
+                sql_query = "SELECT e.insert_date, o.name, d.value, e.lon, e.lat, e.speed, e.azimut, e.sat_number, e.gps_validity, e.event_id, e.row_data, e.accuracy, e.device_code FROM `events` e, `dictionary_events_en` d, `objects` o " & sql_query_line_m & sql_query_line1 & sql_query_line3 & sql_query_line6 & " (e.insert_date BETWEEN '" & from_date & "' and '" & to_date & "') and (e.event_code = d.event_code) and (e.device_code=o.device_code)  and (o.account_id=" & account_id & ") order by e.insert_date desc, e.event_id desc limit " & COLLECTED_DATA_LIMIT
             End If
 
             ' The final SQL text is shown in RichTextBox1.
@@ -425,6 +425,7 @@ Partial Public Class Form_main
                     load_account_detals()
 
                 Catch ex As Exception
+                    MsgBox(ex.Message)
                 End Try
 
                 elem_anable()

@@ -117,10 +117,10 @@ Partial Public Class Form_main
             DataGridView_objects_data.Columns(15).Visible = False
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ' Separate Try, so do_objects_color, elem_anable and the reset of object_refresh still run
-        ' when the load above threw. The Catch above ignores the error and leaves the later column
+        ' when the load above threw. The Catch above shows the error and leaves the later column
         ' settings undone.
         Try
             do_objects_color()
@@ -193,7 +193,7 @@ Partial Public Class Form_main
                 DataGridView_balance.Columns(6).HeaderText = "Description"
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
@@ -438,18 +438,18 @@ Partial Public Class Form_main
 
 
             ' Only the single newest event (highest event_id) of the device inside the inclusive
-            ' date range is used, and the distinct sensors in that event's details are listed with
-            ' names from the table for the language. Sensor ids 84 and 85 are never listed. If the
-            ' device has no event in the range, max returns NULL and only the fixed entries
-            ' remain.
+            ' date range, and of this account, is used, and the distinct sensors in that event's
+            ' details are listed with names from the table for the language. Sensor ids 84 and 85
+            ' are never listed. If the device has no event in the range, max returns NULL and only
+            ' the fixed entries remain.
             If gui_lang = "UA" Then
-                sql = "select s.sensor, r.sensorid from sensors_ua s,(select DISTINCT(d.sensor_id) as sensorid FROM events_details d, (select max(event_id) max_id from events where (insert_date BETWEEN @from_date and @to_date) and (device_code=@device_code) ) e where (e.max_id=d.event_id) ) r where (s.sensor_id=r.sensorid) and (s.sensor_id<>84) and (s.sensor_id<>85) limit 500"
+                sql = "select s.sensor, r.sensorid from sensors_ua s,(select DISTINCT(d.sensor_id) as sensorid FROM events_details d, (select max(event_id) max_id from events where (insert_date BETWEEN @from_date and @to_date) and (device_code=@device_code) and (account_id=@account_id) ) e where (e.max_id=d.event_id) ) r where (s.sensor_id=r.sensorid) and (s.sensor_id<>84) and (s.sensor_id<>85) limit 500"
             End If
             If gui_lang = "RU" Then
-                sql = "select s.sensor, r.sensorid from sensors s,(select DISTINCT(d.sensor_id) as sensorid FROM events_details d, (select max(event_id) max_id from events where (insert_date BETWEEN @from_date and @to_date) and (device_code=@device_code) ) e where (e.max_id=d.event_id) ) r where (s.sensor_id=r.sensorid) and (s.sensor_id<>84) and (s.sensor_id<>85) limit 500"
+                sql = "select s.sensor, r.sensorid from sensors s,(select DISTINCT(d.sensor_id) as sensorid FROM events_details d, (select max(event_id) max_id from events where (insert_date BETWEEN @from_date and @to_date) and (device_code=@device_code) and (account_id=@account_id) ) e where (e.max_id=d.event_id) ) r where (s.sensor_id=r.sensorid) and (s.sensor_id<>84) and (s.sensor_id<>85) limit 500"
             End If
             If gui_lang = "EN" Then
-                sql = "select s.sensor, r.sensorid from sensors_en s,(select DISTINCT(d.sensor_id) as sensorid FROM events_details d, (select max(event_id) max_id from events where (insert_date BETWEEN @from_date and @to_date) and (device_code=@device_code) ) e where (e.max_id=d.event_id) ) r where (s.sensor_id=r.sensorid) and (s.sensor_id<>84) and (s.sensor_id<>85) limit 500"
+                sql = "select s.sensor, r.sensorid from sensors_en s,(select DISTINCT(d.sensor_id) as sensorid FROM events_details d, (select max(event_id) max_id from events where (insert_date BETWEEN @from_date and @to_date) and (device_code=@device_code) and (account_id=@account_id) ) e where (e.max_id=d.event_id) ) r where (s.sensor_id=r.sensorid) and (s.sensor_id<>84) and (s.sensor_id<>85) limit 500"
             End If
             RichTextBox1.Text = sql
 
@@ -457,9 +457,10 @@ Partial Public Class Form_main
             cmd2.Parameters.AddWithValue("@from_date", from_date)
             cmd2.Parameters.AddWithValue("@to_date", to_date)
             cmd2.Parameters.AddWithValue("@device_code", temp)
+            cmd2.Parameters.AddWithValue("@account_id", account_id)
             ' ExecuteReader needs conn already open, unlike Fill, and a MySQL connection allows
             ' one open reader at a time.
-            Dim dr2 As MySqlDataReader = cmd2.ExecuteReader()
+            Using dr2 As MySqlDataReader = cmd2.ExecuteReader()
 
             ' Each row adds a name and its id together, keeping the two lists aligned.
             Do While dr2.Read
@@ -467,12 +468,12 @@ Partial Public Class Form_main
                 ComboBox_notification_sensor_id.Items.Add(dr2.GetValue(1).ToString())
 
             Loop
-            dr2.Close()
+            End Using
             ' Both boxes start on the prompt entry at index 0.
             ComboBox_notification_sensor.SelectedIndex = 0
             ComboBox_notification_sensor_id.SelectedIndex = 0
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -51,7 +51,7 @@ Partial Public Class Form_main
             ComboBox_report_sensor_id.Items.Clear()
             ' This prompt is added whatever gui_lang is. For a value other than UA, RU or EN the
             ' name list gets no prompt and sensor_where1 stays empty, so ExecuteReader throws into
-            ' the empty catch and nothing is selected.
+            ' the catch, which shows the error, and nothing is selected.
             ComboBox_report_sensor_id.Items.Add("Выберите sensor")
             command.Connection = conn
             Dim name_object As String = ComboBox_report_object_list.Text.ToString()
@@ -161,7 +161,7 @@ Partial Public Class Form_main
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
@@ -278,7 +278,7 @@ Partial Public Class Form_main
             '-----------------------------------
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
         ' This second Try runs even when loading failed, so the controls are re-enabled and

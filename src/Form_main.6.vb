@@ -46,7 +46,7 @@ Partial Public Class Form_main
             fs = CreateObject("Scripting.FileSystemObject")
 
             f_r_name = fs.GetAbsolutePathName(YANDEX_FILE)
-            fs.CreateTextFile(f_r_name)
+            fs.CreateTextFile(f_r_name).Close()
             f = fs.GetFile(f_r_name)
 
             ' FileSystemObject constants: 8 opens the file for appending and -2 uses the
@@ -1088,7 +1088,7 @@ Partial Public Class Form_main
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
         ' The stream is closed in its own Try, so it is closed even when building the page

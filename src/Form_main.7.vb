@@ -13,7 +13,7 @@ Partial Public Class Form_main
             '----------------Create a template
             fs = CreateObject("Scripting.FileSystemObject")
             f_r_name = fs.GetAbsolutePathName(GOOGLE_FILE)
-            fs.CreateTextFile(f_r_name)
+            fs.CreateTextFile(f_r_name).Close()
             f = fs.GetFile(f_r_name)
             ' 8 opens the file for appending and -2 writes in the system default ANSI code page,
             ' so the page is only as readable as that code page allows.
@@ -118,6 +118,7 @@ Partial Public Class Form_main
             If ComboBox_map_type.SelectedIndex = 0 Then WebView21.Source = New Uri(f_r_name) 'open WebView2
         Catch ex As Exception
             'ошибка при вызове карты
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -223,10 +224,10 @@ Partial Public Class Form_main
                 Form_sensor_detals.Show()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         Try
-            ' Runs even when the query or chart step failed, since the Try above swallows every
+            ' Runs even when the query or chart step failed, since the Try above catches every
             ' error.
             DataGridView_report.Enabled = True
         Catch ex As Exception

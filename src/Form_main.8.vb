@@ -40,21 +40,21 @@ Partial Public Class Form_main
                     sql_query_addon = ""
                     If gui_lang = "UA" Then
                         sql_query_addon = "select  r.sensor, (CASE WHEN d.text is NULL THEN r.data_value ELSE d.text END) as value " &
-                                            "from (SELECT  s.sensor, e.data_value, e.sensor_id FROM events_details e, sensors_ua s " &
+                                            "from (SELECT  s.sensor, e.data_value, e.sensor_id, e.id FROM events_details e, sensors_ua s " &
                                             "where (e.insert_date >= @from_date) and (e.insert_date <= @to_date) and (e.event_id=@event_id) and (e.sensor_id=s.sensor_id)  order by e.id limit 500) r " &
-                                            " left join (select  text, sensor_id, data_value from sensors_details_ua limit 500) d ON (r.sensor_id=d.sensor_id and r.data_value=d.data_value) limit 500"
+                                            " left join (select  text, sensor_id, data_value from sensors_details_ua) d ON (r.sensor_id=d.sensor_id and r.data_value=d.data_value) order by r.id limit 500"
                     End If
                     If gui_lang = "RU" Then
                         sql_query_addon = "select  r.sensor, (CASE WHEN d.text is NULL THEN r.data_value ELSE d.text END) as value " &
-                                            "from (SELECT  s.sensor, e.data_value, e.sensor_id FROM events_details e, sensors s " &
+                                            "from (SELECT  s.sensor, e.data_value, e.sensor_id, e.id FROM events_details e, sensors s " &
                                             "where (e.insert_date >= @from_date) and (e.insert_date <= @to_date) and (e.event_id=@event_id) and (e.sensor_id=s.sensor_id)  order by e.id limit 500) r " &
-                                            " left join (select  text, sensor_id, data_value from sensors_details limit 500) d ON (r.sensor_id=d.sensor_id and r.data_value=d.data_value) limit 500"
+                                            " left join (select  text, sensor_id, data_value from sensors_details) d ON (r.sensor_id=d.sensor_id and r.data_value=d.data_value) order by r.id limit 500"
                     End If
                     If gui_lang = "EN" Then
                         sql_query_addon = "select  r.sensor, (CASE WHEN d.text is NULL THEN r.data_value ELSE d.text END) as value " &
-                                            "from (SELECT  s.sensor, e.data_value, e.sensor_id FROM events_details e, sensors_en s " &
+                                            "from (SELECT  s.sensor, e.data_value, e.sensor_id, e.id FROM events_details e, sensors_en s " &
                                             "where (e.insert_date >= @from_date) and (e.insert_date <= @to_date) and (e.event_id=@event_id) and (e.sensor_id=s.sensor_id)  order by e.id limit 500) r " &
-                                            " left join (select  text, sensor_id, data_value from sensors_details_en limit 500) d ON (r.sensor_id=d.sensor_id and r.data_value=d.data_value) limit 500"
+                                            " left join (select  text, sensor_id, data_value from sensors_details_en) d ON (r.sensor_id=d.sensor_id and r.data_value=d.data_value) order by r.id limit 500"
                     End If
                     Dim _da As New MySqlDataAdapter(sql_query_addon, conn)
                     _da.SelectCommand.Parameters.AddWithValue("@from_date", from_date)
@@ -173,6 +173,7 @@ Partial Public Class Form_main
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub ToolStripMenuItem_About_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem_About.Click
@@ -245,6 +246,7 @@ Partial Public Class Form_main
             If gui_lang = "RU" Then : MessageBox.Show("Изменения сохранены", "Для информации", MessageBoxButtons.OK) : End If
             If gui_lang = "EN" Then : MessageBox.Show("Changes saved", "For information", MessageBoxButtons.OK) : End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
         Try
             make_object_list()
@@ -261,6 +263,7 @@ Partial Public Class Form_main
             If gui_lang = "RU" Then : MessageBox.Show("Изменения сохранены", "Для информации", MessageBoxButtons.OK) : End If
             If gui_lang = "EN" Then : MessageBox.Show("Changes saved", "For information", MessageBoxButtons.OK) : End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
         elem_anable()
     End Sub
@@ -273,6 +276,7 @@ Partial Public Class Form_main
             If gui_lang = "RU" Then : MessageBox.Show("Изменения сохранены", "Для информации", MessageBoxButtons.OK) : End If
             If gui_lang = "EN" Then : MessageBox.Show("Changes saved", "For information", MessageBoxButtons.OK) : End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
         elem_anable()
     End Sub

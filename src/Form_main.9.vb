@@ -30,8 +30,8 @@ Partial Public Class Form_main
     End Sub
 
     Private Sub Button_color_save_Click(sender As Object, e As EventArgs) Handles Button_color_save.Click
-        ' The catch swallows every error, so elem_anable always runs. On a failed Update no
-        ' message is shown, the reload is skipped and the grid keeps its unsaved edits.
+        ' The catch shows the error and elem_anable always runs. On a failed Update the reload
+        ' is skipped and the grid keeps its unsaved edits.
         elem_disable()
         Try
             ' da_ is shared by every save button. Update runs with whatever commands da_ holds at
@@ -49,7 +49,7 @@ Partial Public Class Form_main
                 MessageBox.Show("Changes saved", "For information", MessageBoxButtons.OK)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         elem_anable()
     End Sub
@@ -109,7 +109,7 @@ Partial Public Class Form_main
                 MessageBox.Show("Changes saved", "For information", MessageBoxButtons.OK)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         elem_anable()
     End Sub
@@ -162,7 +162,7 @@ Partial Public Class Form_main
                 MessageBox.Show("Changes saved", "For information", MessageBoxButtons.OK)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         elem_anable()
     End Sub
@@ -391,16 +391,16 @@ Partial Public Class Form_main
 
     Private Sub Button_send_Click(sender As Object, e As EventArgs) Handles Button_send.Click
 
-        ' Sends a fixed test message. Errors from the send are caught and ignored, so the user
-        ' gets no result either way.
+        ' Sends a fixed test message over TLS, with the mail password of the registry value
+        ' smtp_password. A failed send shows its error.
         Dim smtpClient As New SmtpClient()
         Dim mail As New MailMessage()
         Try
 
             smtpClient.Host = "mail.service.example"
             smtpClient.Port = 587
-            smtpClient.EnableSsl = False
-            smtpClient.Credentials = New System.Net.NetworkCredential("support@service.example", "<smtp-password>")
+            smtpClient.EnableSsl = True
+            smtpClient.Credentials = New System.Net.NetworkCredential("support@service.example", CStr(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "smtp_password", "")))
 
             mail.From = New MailAddress("support@service.example", "МОНИТОР ОКО")
             mail.To.Add(New MailAddress("recipient@mail.example"))
@@ -408,6 +408,7 @@ Partial Public Class Form_main
             mail.Subject = "АВТОМАТИЧЕСКОЕ СООБЩЕНИЕ"
             smtpClient.Send(mail)
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -31,8 +31,8 @@ Partial Public Class Form_main
 
     'чтение файла
     Private Const ForReading As Short = 1
-    Private Const ForWriting As Short = 8
-    Private Const ForAppending As Short = 3
+    Private Const ForWriting As Short = 2
+    Private Const ForAppending As Short = 8
     'Formats
     Private Const TristateUseDefault As Short = -2
     Private Const TristateTrue As Short = -1
@@ -186,12 +186,13 @@ Partial Public Class Form_main
     'Запуск: настройки из реестра, авторизация, загрузка данных учетной записи
     Private Sub Form_main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         startup = True
-        db_server = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_server", db_server_default)
-        db_port = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_port", db_port_default)
-        data_base_name = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "data_base_name", data_base_name_default)
-        db_user_name = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_name", db_user_name_default)
-        db_user_password = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_password", db_user_password_default)
-        url_server = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "url_server", url_server_default)
+        ' GetValue gives Nothing, not the default, while the key itself is missing (first run).
+        db_server = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_server", db_server_default), db_server_default)
+        db_port = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_port", db_port_default), db_port_default)
+        data_base_name = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "data_base_name", data_base_name_default), data_base_name_default)
+        db_user_name = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_name", db_user_name_default), db_user_name_default)
+        db_user_password = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_password", db_user_password_default), db_user_password_default)
+        url_server = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "url_server", url_server_default), url_server_default)
         button_color = Button_object_save.BackColor
         color_attention = Color.Red
 

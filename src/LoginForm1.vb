@@ -38,7 +38,8 @@ Public Class LoginForm1
     Private Sub LoginForm1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Try
             '---
-            Form_main.gui_lang = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Monitor_MIDALIO", "gui_lang", "UA")
+            ' GetValue gives Nothing, not the default, while the key itself is missing.
+            Form_main.gui_lang = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Monitor_MIDALIO", "gui_lang", "UA"), "UA")
             ' Setting SelectedIndex raises SelectedIndexChanged, which relabels the form, builds
             ' the link and writes the value back to the registry. A stored value other than UA, EN
             ' or RU selects nothing, so the designer's Russian texts stay.

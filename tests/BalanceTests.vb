@@ -74,6 +74,10 @@ Module BalanceTests
             Dim demo = table.Select("account='demo'").Single()
             Check(CDbl(demo("Manual_Refill")) = 100 AndAlso CDbl(demo("Manual_Bonus")) = 30 AndAlso CDbl(demo("Device_Payment_auto")) = -4, "demo's sums of the period")
             Check(table.Rows.Count = 3, "one row per account")
+            Messages.Clear()
+            DropConnection(main)
+            main.Button_finanse_report.PerformClick()
+            Check(Messages.Count = 1, "the lost connection is told: " & String.Join(",", Messages))
         Finally
             main.Close()
         End Try

@@ -20,6 +20,11 @@ Module EditTests
             Check(Messages.Contains("Changes saved"), "saved")
             Check(Sql("SELECT concat(description, ' ', color) FROM objects WHERE name='Car 2'").ToString() = "Van 2 FF000000", "the row in the database")
             Check(main.Button_object_save.BackColor = main.button_color, "the save button is back to normal")
+            ' A save the database refuses says why, and the edit stays marked.
+            Messages.Clear()
+            EditCell(grid, 1, RowOf(grid, 1, "Car 2"), DBNull.Value)
+            main.Button_object_save.PerformClick()
+            Check(Messages.SequenceEqual({"Column 'name' cannot be null"}) AndAlso main.Button_object_save.BackColor = main.color_attention, "refused: " & String.Join(",", Messages))
         Finally
             main.Close()
         End Try
@@ -37,6 +42,10 @@ Module EditTests
             Check(grid(7, order).Value.ToString() = "admin" AndAlso TypeOf grid(4, order).Value Is Date, "close time and user stamped")
             main.Button_nariad_save.PerformClick()
             Check(Sql("SELECT concat(is_closed, close_user, close_time IS NOT NULL) FROM patrols WHERE open_notes='to close'").ToString() = "1admin1", "closed in the database")
+            Messages.Clear()
+            EditCell(grid, 5, RowOf(grid, 2, "to close"), New String("x"c, 300))
+            main.Button_nariad_save.PerformClick()
+            Check(Messages.SequenceEqual({"Data too long for column 'close_notes' at row 1"}), "a note too long: " & String.Join(",", Messages))
         Finally
             main.Close()
         End Try
@@ -44,6 +53,9 @@ Module EditTests
 
     Sub NotificationIsAdded()
         Dim before = CInt(Sql("SELECT count(*) FROM notification"))
+        ' A newer event of the same device code in another account gives no sources.
+        Sql("INSERT INTO events (event_id, insert_date, device_code, event_code, account_id) VALUES (100, '2026-12-01 09:40:00', 'D001', 1, 3)")
+        Sql("INSERT INTO events_details (event_id, sensor_id, data_value, insert_date) VALUES (100, 2, 1, '2026-12-01 09:40:00')")
         Dim main = SignIn("demo", "demo", "admin", "admin")
         Try
             ShowDay(main)
@@ -58,7 +70,13 @@ Module EditTests
             EditCell(main.DataGridView_notification, 2, 0, "30")
             main.Button_notification_save.PerformClick()
             Check(Sql("SELECT target_value FROM notification ORDER BY id DESC LIMIT 1").ToString() = "30", "the edit saved")
+            Messages.Clear()
+            EditCell(main.DataGridView_notification, 8, 0, String.Join(",", Enumerable.Repeat("someone@mail.example", 15)))
+            main.Button_notification_save.PerformClick()
+            Check(Messages.SequenceEqual({"Data too long for column 'email' at row 1"}), "too many addresses: " & String.Join(",", Messages))
         Finally
+            Sql("DELETE FROM events_details WHERE event_id=100")
+            Sql("DELETE FROM events WHERE event_id=100")
             main.Close()
         End Try
     End Sub
@@ -82,6 +100,17 @@ Module EditTests
             EditCell(main.DataGridView_autoreplace, 2, 0, "Seen")
             main.Button_autoreplace_save.PerformClick()
             Check(Sql("SELECT autoreplace FROM event_text_replace WHERE account_id=1").ToString() = "Seen", "the text rule saved")
+            ' Saves the database refuses say why.
+            Messages.Clear()
+            EditCell(main.DataGridView_autoreplace, 1, 0, DBNull.Value)
+            main.Button_autoreplace_save.PerformClick()
+            main.TabControl1.SelectedIndex = 7
+            EditCell(main.DataGridView_text_color, 1, 0, DBNull.Value)
+            main.Button_color_save.PerformClick()
+            main.TabControl1.SelectedIndex = 6
+            EditCell(users, 0, RowOf(users, 0, "operator"), DBNull.Value)
+            main.Button_admin_save.PerformClick()
+            Check(Messages.SequenceEqual({"Column 'text' cannot be null", "Column 'text' cannot be null", "Column 'user' cannot be null"}), "refused: " & String.Join(",", Messages))
         Finally
             main.Close()
         End Try

@@ -53,6 +53,20 @@ Module EventTests
             Check(values("Battery").Cells(1).Value.ToString() = "LOW" AndAlso values("Battery").Cells(1).Style.BackColor = Color.Yellow, "LOW in yellow")
             Check(values("Power").Cells(1).Value.ToString() = "ON" AndAlso values("Power").Cells(1).Style.BackColor = Color.LightGreen, "ON in green")
             Check(values("Temperature").Cells(1).Value.ToString() = "23", "a value without text")
+            ' ON inside another word keeps the alarm red; a text past the lookup table's 500th row
+            ' is found.
+            Sql("UPDATE sensors_details_en SET text='ZONE ALARM' WHERE text='ALARM'")
+            Sql("INSERT INTO sensors_details_en (sensor_id, data_value, text) SELECT 99, seq, 'filler' FROM seq_1_to_500")
+            Sql("INSERT INTO sensors_details_en (sensor_id, data_value, text) VALUES (3, 23, 'HOT')")
+            Try
+                ClickCell(grid, 0, grid.CurrentCell.RowIndex)
+                values = Rows(detail).ToDictionary(Function(r) r.Cells(0).Value.ToString(), Function(r) r)
+                Check(values("Zone 1").Cells(1).Value.ToString() = "ZONE ALARM" AndAlso values("Zone 1").Cells(1).Style.BackColor = Color.Red, "ZONE ALARM in red")
+                Check(values("Temperature").Cells(1).Value.ToString() = "HOT", "the text of a lookup row past the 500th")
+            Finally
+                Sql("UPDATE sensors_details_en SET text='ALARM' WHERE text='ZONE ALARM'")
+                Sql("DELETE FROM sensors_details_en WHERE sensor_id=99 OR text='HOT'")
+            End Try
         Finally
             main.Close()
         End Try

@@ -22,6 +22,7 @@ Module ExportTests
     End Function
 
     Sub SheetsFollowTheTickedBoxes()
+        Sql("UPDATE objects SET name='Car 2 & <Van>' WHERE name='Car 2'")
         Dim main = SignIn("demo", "demo", "admin", "admin")
         Try
             ShowDay(main)
@@ -42,11 +43,13 @@ Module ExportTests
                 Check(written(1)(0) = sheet.Item2(0, 0).Value.ToString() AndAlso written.Last()(1) = sheet.Item2(1, Rows(sheet.Item2).Count - 1).Value.ToString(), sheet.Item1 & " values")
             Next
             Check(book("Report")(1).Take(4).SequenceEqual({"Temperature", "9.5", "19", "23"}), "the report's figures")
+            Check(book("Event").Any(Function(r) r(1) = "Car 2 & <Van>"), "a name with & and <")
             main.CheckBox_export_event.Checked = False
             main.CheckBox_export_graph.Checked = False
             Check(Export(main).Keys.SequenceEqual({"Report", "Balance"}), "only the ticked boxes")
             Forms.Form_sensor_detals.Close()
         Finally
+            Sql("UPDATE objects SET name='Car 2' WHERE name='Car 2 & <Van>'")
             main.Close()
         End Try
     End Sub

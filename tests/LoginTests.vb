@@ -61,5 +61,13 @@ Module LoginTests
             Check(result.Output.Contains("message: " & attempt.Item2), "message for " & String.Join(" ", attempt.Item1) & ": " & result.Output)
             Check(Not result.Output.Contains("signed in"), "the program ended")
         Next
+        ' A user query that fails ends the sign-in too, with the error.
+        RootSql("RENAME TABLE users TO users_away")
+        Try
+            Dim result = SignInChild("demo", "demo", "admin", "admin")
+            Check(result.Output.Contains("message: Table 'midalio.users' doesn't exist") AndAlso Not result.Output.Contains("signed in"), "no users table: " & result.Output)
+        Finally
+            RootSql("RENAME TABLE users_away TO users")
+        End Try
     End Sub
 End Module

@@ -118,6 +118,19 @@ Module Program
         End Using
     End Function
 
+    ''' <summary>Runs SQL as the database's root, through the socket of db/serve.</summary>
+    Sub RootSql(text As String)
+        Using p = Process.Start(New ProcessStartInfo("mariadb", "-S /tmp/midalio-db/sock midalio -e """ & text & """") With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    ''' <summary>Ends the program's database session on the server, as a dropped connection does.</summary>
+    Sub DropConnection(main As Form_main)
+        Dim conn = DirectCast(GetType(Form_main).GetField("conn", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), MySqlConnection)
+        Sql("KILL " & conn.ServerThread)
+    End Sub
+
     ''' <summary>Runs this test program as a child that signs in with the given values.</summary>
     Function SignInChild(ParamArray values() As String) As (ExitCode As Integer, Output As String)
         Dim info As New ProcessStartInfo("mono", """" & Reflection.Assembly.GetExecutingAssembly().Location & """ --sign-in " & String.Join(" ", values)) With {.UseShellExecute = False, .RedirectStandardOutput = True}

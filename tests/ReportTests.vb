@@ -36,6 +36,11 @@ Module ReportTests
             main.ComboBox_map_type.SelectedIndex = 1
             ClickCell(main.DataGridView_report, 0, 2)
             Check(File.ReadAllText("yandex_API_1_1.html").Contains("new YMaps.GeoPoint(0.05,0)"), "the parking place on the map")
+            ' A report the database fails says why.
+            Messages.Clear()
+            DropConnection(main)
+            Report(main, 1, 3, "Tracker")
+            Check(Messages.Count = 1, "the lost connection is told: " & String.Join(",", Messages))
         Finally
             main.Close()
         End Try
