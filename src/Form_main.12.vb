@@ -206,11 +206,12 @@ Partial Public Class Form_main
             If SentInfo.Scheme = Uri.UriSchemeHttp Then
                 Dim oHttpRequest As HttpWebRequest = CType(WebRequest.Create(SentInfo), HttpWebRequest)
                 oHttpRequest.Method = "POST"
-                Dim oHttpResponse As HttpWebResponse = CType(oHttpRequest.GetResponse(), HttpWebResponse)
+                Using oHttpResponse As HttpWebResponse = CType(oHttpRequest.GetResponse(), HttpWebResponse)
                 Dim oSR As System.IO.StreamReader = New System.IO.StreamReader(oHttpResponse.GetResponseStream())
                 Dim html As String = oSR.ReadToEnd()
                 oHttpResponse.Close()
                 Return html
+                End Using
 
             End If
         Catch ex As Exception
@@ -227,11 +228,12 @@ Partial Public Class Form_main
                 'Of course we will use HTTP
                 Dim oHttpRequest As HttpWebRequest = CType(WebRequest.Create(SentInfo), HttpWebRequest)
                 oHttpRequest.Method = "GET"
-                Dim oHttpResponse As HttpWebResponse = CType(oHttpRequest.GetResponse(), HttpWebResponse)
+                Using oHttpResponse As HttpWebResponse = CType(oHttpRequest.GetResponse(), HttpWebResponse)
                 Dim oSR As System.IO.StreamReader = New System.IO.StreamReader(oHttpResponse.GetResponseStream())
                 Dim html As String = oSR.ReadToEnd()
                 oHttpResponse.Close()
                 Return html
+                End Using
             End If
         Catch ex As Exception
             ' Catch all exceptions including: URL not found, invalid syntax, etc.
