@@ -186,13 +186,14 @@ Partial Public Class Form_main
     'Запуск: настройки из реестра, авторизация, загрузка данных учетной записи
     Private Sub Form_main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         startup = True
-        ' GetValue gives Nothing, not the default, while the key itself is missing (first run).
-        db_server = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_server", db_server_default), db_server_default)
-        db_port = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_port", db_port_default), db_port_default)
-        data_base_name = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "data_base_name", data_base_name_default), data_base_name_default)
-        db_user_name = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_name", db_user_name_default), db_user_name_default)
-        db_user_password = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_password", db_user_password_default), db_user_password_default)
-        url_server = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "url_server", url_server_default), url_server_default)
+        ' GetValue gives Nothing for a missing value, and also while the key itself is missing
+        ' (first run), so If supplies the default.
+        db_server = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_server", Nothing), db_server_default)
+        db_port = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_port", Nothing), db_port_default)
+        data_base_name = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "data_base_name", Nothing), data_base_name_default)
+        db_user_name = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_name", Nothing), db_user_name_default)
+        db_user_password = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "db_user_password", Nothing), db_user_password_default)
+        url_server = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "url_server", Nothing), url_server_default)
         button_color = Button_object_save.BackColor
         color_attention = Color.Red
 

@@ -38,8 +38,9 @@ Public Class LoginForm1
     Private Sub LoginForm1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Try
             '---
-            ' GetValue gives Nothing, not the default, while the key itself is missing.
-            Form_main.gui_lang = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Monitor_MIDALIO", "gui_lang", "UA"), "UA")
+            ' GetValue gives Nothing for a missing value, and also while the key itself is missing, so
+            ' If supplies the default.
+            Form_main.gui_lang = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Monitor_MIDALIO", "gui_lang", Nothing), "UA")
             ' Setting SelectedIndex raises SelectedIndexChanged, which relabels the form, builds
             ' the link and writes the value back to the registry. A stored value other than UA, EN
             ' or RU selects nothing, so the designer's Russian texts stay.
