@@ -237,9 +237,9 @@ Partial Public Class Form_main
                     DataGridView_report.RowHeadersWidth = 30
 
                     DataGridView_report.Columns(0).Width = 180
-                    DataGridView_report.Columns(1).Width = MIN_STOYANKA_LEN
-                    DataGridView_report.Columns(2).Width = MIN_STOYANKA_LEN
-                    DataGridView_report.Columns(3).Width = MIN_STOYANKA_LEN
+                    DataGridView_report.Columns(1).Width = 120
+                    DataGridView_report.Columns(2).Width = 120
+                    DataGridView_report.Columns(3).Width = 120
 
                     DataGridView_report.Columns(4).Visible = False
 
@@ -418,7 +418,7 @@ Partial Public Class Form_main
                                         ' since 10:00:00 with fast rows at 10:05:00 and 10:05:12
                                         ' gives parking 10:00:00–10:05:00, and motion opens at
                                         ' 10:05:00.
-                                        If (CDate(record_time) - CDate(next_time)).TotalSeconds > 10 Then
+                                        If (CDate(record_time) - CDate(next_time)).TotalSeconds > MIN_DVIZHENIE_LEN Then
                                             record_time = next_time
                                             DataGridView_report.Rows.Add(1)
                                             j += 1
@@ -494,7 +494,7 @@ Partial Public Class Form_main
                                         ' ends at that reading. Example: slow rows at 11:00:00 and
                                         ' 11:02:01 end the motion at 11:00:00. A slow row at
                                         ' 11:01:50 alone would leave the change pending.
-                                        If (CDate(record_time) - CDate(next_time)).TotalSeconds > 120 Then
+                                        If (CDate(record_time) - CDate(next_time)).TotalSeconds > MIN_STOYANKA_LEN Then
                                             ' The close time replaces record_time. After the loop,
                                             ' record_time holds either the last row's time or this
                                             ' close time.
@@ -609,11 +609,11 @@ Partial Public Class Form_main
 
                 DataGridView_report.RowHeadersWidth = 30
 
-                DataGridView_report.Columns(0).Width = MIN_STOYANKA_LEN
+                DataGridView_report.Columns(0).Width = 120
                 DataGridView_report.Columns(1).Width = 80
-                DataGridView_report.Columns(2).Width = MIN_STOYANKA_LEN
-                DataGridView_report.Columns(3).Width = MIN_STOYANKA_LEN
-                DataGridView_report.Columns(9).Width = MIN_STOYANKA_LEN
+                DataGridView_report.Columns(2).Width = 120
+                DataGridView_report.Columns(3).Width = 120
+                DataGridView_report.Columns(9).Width = 120
 
 
             End If
@@ -802,10 +802,10 @@ Partial Public Class Form_main
                 Next
 
                 DataGridView_report.RowHeadersWidth = 30
-                DataGridView_report.Columns(0).Width = MIN_STOYANKA_LEN
-                DataGridView_report.Columns(1).Width = MIN_STOYANKA_LEN
-                DataGridView_report.Columns(2).Width = MIN_STOYANKA_LEN
-                DataGridView_report.Columns(8).Width = MIN_STOYANKA_LEN
+                DataGridView_report.Columns(0).Width = 120
+                DataGridView_report.Columns(1).Width = 120
+                DataGridView_report.Columns(2).Width = 120
+                DataGridView_report.Columns(8).Width = 120
 
             End If
 

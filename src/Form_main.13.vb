@@ -72,10 +72,9 @@ Partial Public Class Form_main
                 TabControl1.TabPages(7).Text = "Колір"
                 TabControl1.TabPages(8).Text = "Текст"
                 TabControl1.TabPages(9).Text = "Баланс"
-                ' MIN_DVIZHENIE_LEN is 10, so this addresses the eleventh tab and sets its caption
-                ' to a single space. TabControl1 must have at least eleven pages, or this throws
-                ' and the outer Catch skips everything after it.
-                TabControl1.TabPages(MIN_DVIZHENIE_LEN).Text = " "
+                ' The eleventh tab gets a single space as its caption. TabControl1 must have at
+                ' least eleven pages, or this throws and the outer Catch skips everything after it.
+                TabControl1.TabPages(10).Text = " "
 
                 TabControl_detal.TabPages(0).Text = "Деталізація"
                 TabControl_detal.TabPages(1).Text = "Карта"
@@ -168,7 +167,7 @@ Partial Public Class Form_main
                 TabControl1.TabPages(7).Text = "Color"
                 TabControl1.TabPages(8).Text = "Text"
                 TabControl1.TabPages(9).Text = "Balance"
-                TabControl1.TabPages(MIN_DVIZHENIE_LEN).Text = " "
+                TabControl1.TabPages(10).Text = " "
 
                 TabControl_detal.TabPages(0).Text = "Detail"
                 TabControl_detal.TabPages(1).Text = "Map"
@@ -260,7 +259,7 @@ Partial Public Class Form_main
                 TabControl1.TabPages(7).Text = "Цвет"
                 TabControl1.TabPages(8).Text = "Текст"
                 TabControl1.TabPages(9).Text = "Баланс"
-                TabControl1.TabPages(MIN_DVIZHENIE_LEN).Text = " "
+                TabControl1.TabPages(10).Text = " "
 
                 TabControl_detal.TabPages(0).Text = "Детализация"
                 TabControl_detal.TabPages(1).Text = "Карта"

@@ -7,7 +7,7 @@ Partial Public Class Form_main
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Used in this file only as the width of the time column.
+    ''' Shortest parking, in seconds, that the parking/motion report counts.
     ''' </summary>
     Const MIN_STOYANKA_LEN As Integer = 120
 
@@ -258,7 +258,7 @@ Partial Public Class Form_main
                 DataGridView_collected_data.Columns.Item(8).HeaderText = "Достовірність координат"
                 ' Column 10 is row_data. Columns 9 and 12, event_id and device_code, keep their
                 ' field names.
-                DataGridView_collected_data.Columns.Item(MIN_DVIZHENIE_LEN).HeaderText = "Пакет з даними"
+                DataGridView_collected_data.Columns.Item(10).HeaderText = "Пакет з даними"
                 DataGridView_collected_data.Columns.Item(11).HeaderText = "Точність, м"
             End If
             If gui_lang = "RU" Then
@@ -271,7 +271,7 @@ Partial Public Class Form_main
                 DataGridView_collected_data.Columns.Item(6).HeaderText = "Направление, гр"
                 DataGridView_collected_data.Columns.Item(7).HeaderText = "Количество спутников"
                 DataGridView_collected_data.Columns.Item(8).HeaderText = "Достоверность координат"
-                DataGridView_collected_data.Columns.Item(MIN_DVIZHENIE_LEN).HeaderText = "Пакет с данными"
+                DataGridView_collected_data.Columns.Item(10).HeaderText = "Пакет с данными"
                 DataGridView_collected_data.Columns.Item(11).HeaderText = "Точность, м"
             End If
             If gui_lang = "EN" Then
@@ -284,7 +284,7 @@ Partial Public Class Form_main
                 DataGridView_collected_data.Columns.Item(6).HeaderText = "Direction, degree"
                 DataGridView_collected_data.Columns.Item(7).HeaderText = "Number of satellites"
                 DataGridView_collected_data.Columns.Item(8).HeaderText = "Reliability of coordinate"
-                DataGridView_collected_data.Columns.Item(MIN_DVIZHENIE_LEN).HeaderText = "Row data"
+                DataGridView_collected_data.Columns.Item(10).HeaderText = "Row data"
                 DataGridView_collected_data.Columns.Item(11).HeaderText = "Accuracy, m"
             End If
 
@@ -292,7 +292,7 @@ Partial Public Class Form_main
             ' refreshes.
             If Not collected_data_first Then
                 DataGridView_collected_data.RowHeadersWidth = 70
-                DataGridView_collected_data.Columns.Item(0).Width = MIN_STOYANKA_LEN
+                DataGridView_collected_data.Columns.Item(0).Width = 120
                 DataGridView_collected_data.Columns.Item(1).Width = 150
                 DataGridView_collected_data.Columns.Item(2).Width = 310
                 ' event_id stays in the table for the sort but is hidden.
@@ -381,8 +381,8 @@ Partial Public Class Form_main
                         DataGridView_accounts.Columns.Item(7).HeaderText = "Вартість грн/sms"
                         DataGridView_accounts.Columns.Item(8).HeaderText = "Кредит, грн"
                         DataGridView_accounts.Columns.Item(9).HeaderText = "Безготівковий"
-                        DataGridView_accounts.Columns.Item(MIN_DVIZHENIE_LEN).HeaderText = "Хеш паролю облікового запису"
-                        DataGridView_accounts.Columns.Item(USER_COL).HeaderText = "Вартість грн/день за один прилад режиму ""online"""
+                        DataGridView_accounts.Columns.Item(10).HeaderText = "Хеш паролю облікового запису"
+                        DataGridView_accounts.Columns.Item(13).HeaderText = "Вартість грн/день за один прилад режиму ""online"""
                     End If
                     If gui_lang = "RU" Then
                         DataGridView_accounts.Columns.Item(0).HeaderText = "Учетная запись"
@@ -395,8 +395,8 @@ Partial Public Class Form_main
                         DataGridView_accounts.Columns.Item(7).HeaderText = "Стоимость грн/sms"
                         DataGridView_accounts.Columns.Item(8).HeaderText = "Кредит, грн"
                         DataGridView_accounts.Columns.Item(9).HeaderText = "Безналичный"
-                        DataGridView_accounts.Columns.Item(MIN_DVIZHENIE_LEN).HeaderText = "Хеш пароля учетной записи"
-                        DataGridView_accounts.Columns.Item(USER_COL).HeaderText = "Стоимость грн/день за один прибор в режиме ""online"""
+                        DataGridView_accounts.Columns.Item(10).HeaderText = "Хеш пароля учетной записи"
+                        DataGridView_accounts.Columns.Item(13).HeaderText = "Стоимость грн/день за один прибор в режиме ""online"""
                     End If
                     If gui_lang = "EN" Then
                         DataGridView_accounts.Columns.Item(0).HeaderText = "Account"
@@ -409,8 +409,8 @@ Partial Public Class Form_main
                         DataGridView_accounts.Columns.Item(7).HeaderText = "Price UAH/sms"
                         DataGridView_accounts.Columns.Item(8).HeaderText = "Credit, UAH"
                         DataGridView_accounts.Columns.Item(9).HeaderText = "Cashless"
-                        DataGridView_accounts.Columns.Item(MIN_DVIZHENIE_LEN).HeaderText = "Hash account password"
-                        DataGridView_accounts.Columns.Item(USER_COL).HeaderText = "Price UAH/day per device ""online"""
+                        DataGridView_accounts.Columns.Item(10).HeaderText = "Hash account password"
+                        DataGridView_accounts.Columns.Item(13).HeaderText = "Price UAH/day per device ""online"""
                     End If
                     DataGridView_accounts.Columns.Item(0).Width = 100
                     DataGridView_accounts.Columns.Item(1).Width = 100
@@ -418,7 +418,7 @@ Partial Public Class Form_main
                     DataGridView_accounts.Columns.Item(3).Width = 100
                     ' The password hash (10), account_id (11) and account name (0) cannot be
                     ' edited in the grid.
-                    DataGridView_accounts.Columns.Item(MIN_DVIZHENIE_LEN).ReadOnly = True
+                    DataGridView_accounts.Columns.Item(10).ReadOnly = True
                     DataGridView_accounts.Columns.Item(11).ReadOnly = True
                     DataGridView_accounts.Columns.Item(0).ReadOnly = True
 

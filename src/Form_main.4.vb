@@ -63,7 +63,7 @@ Partial Public Class Form_main
                 DataGridView_objects_data.Columns(7).HeaderText = "Довгота, гр"
                 DataGridView_objects_data.Columns(8).HeaderText = "Широта, гр"
                 DataGridView_objects_data.Columns(9).HeaderText = "Колір"
-                DataGridView_objects_data.Columns(MIN_DVIZHENIE_LEN).HeaderText = "Номер SIM-карти приладу"
+                DataGridView_objects_data.Columns(10).HeaderText = "Номер SIM-карти приладу"
                 DataGridView_objects_data.Columns(11).HeaderText = "Секретний код приладу"
                 DataGridView_objects_data.Columns(12).HeaderText = "Одометер"
                 DataGridView_objects_data.Columns(USER_COL).HeaderText = "Користувачі"
@@ -80,7 +80,7 @@ Partial Public Class Form_main
                 DataGridView_objects_data.Columns(7).HeaderText = "Долгота, гр"
                 DataGridView_objects_data.Columns(8).HeaderText = "Широта, гр"
                 DataGridView_objects_data.Columns(9).HeaderText = "Цвет"
-                DataGridView_objects_data.Columns(MIN_DVIZHENIE_LEN).HeaderText = "Номер SIM-карты прибора"
+                DataGridView_objects_data.Columns(10).HeaderText = "Номер SIM-карты прибора"
                 DataGridView_objects_data.Columns(11).HeaderText = "Секретный код прибора"
                 DataGridView_objects_data.Columns(12).HeaderText = "Одометер"
                 DataGridView_objects_data.Columns(USER_COL).HeaderText = "Пользователи"
@@ -97,7 +97,7 @@ Partial Public Class Form_main
                 DataGridView_objects_data.Columns(7).HeaderText = "Longitude, degree"
                 DataGridView_objects_data.Columns(8).HeaderText = "Latitude, degree"
                 DataGridView_objects_data.Columns(9).HeaderText = "Color"
-                DataGridView_objects_data.Columns(MIN_DVIZHENIE_LEN).HeaderText = "Device's phone"
+                DataGridView_objects_data.Columns(10).HeaderText = "Device's phone"
                 DataGridView_objects_data.Columns(11).HeaderText = "Device's secret code"
                 DataGridView_objects_data.Columns(12).HeaderText = "Odometer"
                 DataGridView_objects_data.Columns(USER_COL).HeaderText = "Users"
@@ -261,9 +261,9 @@ Partial Public Class Form_main
                 End If
                 ' user_id and account_id stay in the table but cannot be seen or edited.
                 DataGridView_admin.Columns(9).ReadOnly = True
-                DataGridView_admin.Columns(MIN_DVIZHENIE_LEN).ReadOnly = True
+                DataGridView_admin.Columns(10).ReadOnly = True
                 DataGridView_admin.Columns(9).Visible = False
-                DataGridView_admin.Columns(MIN_DVIZHENIE_LEN).Visible = False
+                DataGridView_admin.Columns(10).Visible = False
             Else
                 Button_admin_save.Visible = False
                 DataGridView_admin.Visible = False

@@ -214,8 +214,7 @@ Partial Public Class Form_main
             DataGridView_notification.Columns(0).ReadOnly = True
             DataGridView_notification.Columns(1).ReadOnly = True
 
-            ' USER_COL is 13, the lang column of this SELECT.
-            DataGridView_notification.Columns(USER_COL).ReadOnly = True
+            DataGridView_notification.Columns(13).ReadOnly = True
 
             If gui_lang = "UA" Then
                 DataGridView_notification.Columns(0).HeaderText = "Об'экт"
@@ -226,10 +225,8 @@ Partial Public Class Form_main
                 DataGridView_notification.Columns(7).HeaderText = "Відправити e-mail"
                 DataGridView_notification.Columns(8).HeaderText = "Перелік e-mail через кому"
                 DataGridView_notification.Columns(9).HeaderText = "Відправити SMS"
-                ' MIN_DVIZHENIE_LEN is 10, used here as the phone column index. Changing that
-                ' constant moves this header and the hiding below.
-                DataGridView_notification.Columns(MIN_DVIZHENIE_LEN).HeaderText = "Номери телефонів через кому"
-                DataGridView_notification.Columns(USER_COL).HeaderText = "Мова сповіщення"
+                DataGridView_notification.Columns(10).HeaderText = "Номери телефонів через кому"
+                DataGridView_notification.Columns(13).HeaderText = "Мова сповіщення"
                 '----------------------------------------------------
             End If
             If gui_lang = "RU" Then
@@ -241,8 +238,8 @@ Partial Public Class Form_main
                 DataGridView_notification.Columns(7).HeaderText = "Отправить e-mail"
                 DataGridView_notification.Columns(8).HeaderText = "Список e-mail через запятую"
                 DataGridView_notification.Columns(9).HeaderText = "Отправить SMS"
-                DataGridView_notification.Columns(MIN_DVIZHENIE_LEN).HeaderText = "Номера телефонов через запятую"
-                DataGridView_notification.Columns(USER_COL).HeaderText = "Язык оповещения"
+                DataGridView_notification.Columns(10).HeaderText = "Номера телефонов через запятую"
+                DataGridView_notification.Columns(13).HeaderText = "Язык оповещения"
                 '----------------------------------------------------
             End If
             If gui_lang = "EN" Then
@@ -254,8 +251,8 @@ Partial Public Class Form_main
                 DataGridView_notification.Columns(7).HeaderText = "Send e-mail"
                 DataGridView_notification.Columns(8).HeaderText = "List of e-mail comma separation"
                 DataGridView_notification.Columns(9).HeaderText = "Send SMS"
-                DataGridView_notification.Columns(MIN_DVIZHENIE_LEN).HeaderText = "Phone list with comma separation"
-                DataGridView_notification.Columns(USER_COL).HeaderText = "Notification language"
+                DataGridView_notification.Columns(10).HeaderText = "Phone list with comma separation"
+                DataGridView_notification.Columns(13).HeaderText = "Notification language"
                 '----------------------------------------------------
             End If
 
@@ -268,7 +265,7 @@ Partial Public Class Form_main
 
             ' The SMS flag and phone list stay in each row but are not shown.
             DataGridView_notification.Columns(9).Visible = False
-            DataGridView_notification.Columns(MIN_DVIZHENIE_LEN).Visible = False
+            DataGridView_notification.Columns(10).Visible = False
 
             DataGridView_notification.Columns(11).ReadOnly = True
             DataGridView_notification.Columns(12).ReadOnly = True

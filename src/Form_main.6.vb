@@ -3,9 +3,9 @@ Partial Public Class Form_main
 
     Private Sub load_map(selection As Boolean, source As Integer)
 
-        ' Static means the value is set from MIN_DVIZHENIE_LEN on the first call only and then
-        ' kept between calls. It is the zoom argument of every setCenter written below.
-        Static a_map As Integer = MIN_DVIZHENIE_LEN
+        ' Static means the value is set on the first call only and then kept between calls. It
+        ' is the zoom argument of every setCenter written below.
+        Static a_map As Integer = 10
 
         Try
 

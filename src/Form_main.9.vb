@@ -222,7 +222,7 @@ Partial Public Class Form_main
 
     Private Sub DataGridView_admin_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView_admin.CellValueChanged
         Try
-            set_cell(DataGridView_admin(MIN_DVIZHENIE_LEN, DataGridView_admin.SelectedCells.Item(0).RowIndex), account_id)
+            set_cell(DataGridView_admin(10, DataGridView_admin.SelectedCells.Item(0).RowIndex), account_id)
             Button_admin_save.BackColor = color_attention
         Catch ex As Exception
 
@@ -530,7 +530,7 @@ Partial Public Class Form_main
                 ' Progress is the share of objects done, scaled by 100. With count_ = 3, index 1
                 ' reports 33 and index 3 reports 100. count_ is at least 1 inside the loop, so it
                 ' never divides by zero.
-                bgw.ReportProgress((TABCONTROL_DETAL_TABLES_HEIGHT_MIN * index) / count_)
+                bgw.ReportProgress((100 * index) / count_)
 
             Next
         Catch ex As Exception

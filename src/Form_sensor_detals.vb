@@ -72,7 +72,7 @@ Public Class Form_sensor_detals
                 ' Chart height is form height minus 100, so 470 gives 370 and the button lands at
                 ' 400, as in the designer.
                 Chart1.Height = GRAF_HEIGHT_MIN + Me.Height - FORM_HEIGHT_MIN
-                Button_save_object.Location = New Point(12, Me.Height - GRAF_HEIGHT_MIN)
+                Button_save_object.Location = New Point(12, Me.Height - 70)
             Else
                 ' At 170 or below the chart stays 70 high and the button is fixed at 100.
                 Chart1.Height = GRAF_HEIGHT_MIN
