@@ -378,7 +378,7 @@ Partial Public Class Form_main
                             End If
                             amount_distance = 0
                             first_time_move = False
-                            If speed_data >= 2 Then
+                            If speed_data >= SPEED_MIN Then
                                 first_time_move = True
                             End If
                             stoyanka_na_chekanii = False
@@ -410,7 +410,7 @@ Partial Public Class Form_main
                             ' means it is motion. Opening uses speed >= 2, but switching uses > 2
                             ' and < 2, so a reading of exactly 2 neither starts nor ends motion.
                             If first_time_move = False Then
-                                If speed_data > 2 Then
+                                If speed_data > SPEED_MIN Then
                                     If stoyanka_na_chekanii = True Then
                                         ' Parking closes only when readings above 2 persist for
                                         ' more than 10 s after the first fast reading, and it
@@ -474,7 +474,7 @@ Partial Public Class Form_main
                                 ' above 2 and both coordinates present. A slow row does not clear
                                 ' the anchor, so the next fast row measures from the last fast
                                 ' fix.
-                                If Not (parking_coord_lon = "" Or parking_coord_lat = "") And speed_data > 2 Then
+                                If Not (parking_coord_lon = "" Or parking_coord_lat = "") And speed_data > SPEED_MIN Then
 
                                     If Not (before_parking_coord_lon = "" Or before_parking_coord_lat = "") Then
 
@@ -487,7 +487,7 @@ Partial Public Class Form_main
 
                                 End If
 
-                                If speed_data < 2 Then
+                                If speed_data < SPEED_MIN Then
                                     If dvizhenie_na_chekanii = True Then
                                         ' Motion closes only when readings below 2 persist for
                                         ' more than 120 s after the first slow reading, and it
@@ -737,7 +737,7 @@ Partial Public Class Form_main
                         ' Here a speed of exactly 2 already counts, unlike the > 2 rule in the
                         ' interval report. Rows at 2 add mileage in this report but not in that
                         ' one.
-                        If Not (parking_coord_lon = "" Or parking_coord_lat = "") And speed_data >= 2 Then
+                        If Not (parking_coord_lon = "" Or parking_coord_lat = "") And speed_data >= SPEED_MIN Then
 
                             If Not (before_parking_coord_lon = "" Or before_parking_coord_lat = "") Then
 

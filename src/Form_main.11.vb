@@ -321,25 +321,25 @@ Partial Public Class Form_main
                 ' TabControl1 is sized first because the grid heights are derived from its new
                 ' height. Example: a form 100 px taller than FORM_HEIGHT_MIN gives a tab height of
                 ' 280 and grids of TABCONTROL1_TABLES_HEIGHT_MIN + 100.
-                Me.TabControl1.Height = 180 + Me.Height - FORM_HEIGHT_MIN
-                Me.DataGridView_collected_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
-                Me.DataGridView_objects_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
-                Me.DataGridView_nariad_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
-                Me.DataGridView_balance.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
-                Me.DataGridView_admin.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
-                Me.DataGridView_autoreplace.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
-                Me.DataGridView_report.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
-                Me.DataGridView_text_color.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
-                Me.DataGridView_notification.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - 180
+                Me.TabControl1.Height = TABCONTROL1_HEIGHT_MIN + Me.Height - FORM_HEIGHT_MIN
+                Me.DataGridView_collected_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
+                Me.DataGridView_objects_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
+                Me.DataGridView_nariad_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
+                Me.DataGridView_balance.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
+                Me.DataGridView_admin.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
+                Me.DataGridView_autoreplace.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
+                Me.DataGridView_report.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
+                Me.DataGridView_text_color.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
+                Me.DataGridView_notification.Height = TABCONTROL1_TABLES_HEIGHT_MIN + Me.TabControl1.Height - TABCONTROL1_HEIGHT_MIN
 
 
-                Me.TabControl_detal.Height = 180 + Me.Height - FORM_HEIGHT_MIN
-                Me.DataGridView_object_detail.Height = TABCONTROL_DETAL_TABLES_HEIGHT_MIN + Me.TabControl_detal.Height - 180
-                Me.DataGridView_event_detals.Height = TABCONTROL_DETAL_TABLES_HEIGHT_MIN + Me.TabControl_detal.Height - 180
-                Me.WebBrowser1.Height = TABCONTROL_DETAL_BROWSER_HEIGHT_MIN + Me.TabControl_detal.Height - 180
-                Me.WebView21.Height = TABCONTROL_DETAL_BROWSER_HEIGHT_MIN + Me.TabControl_detal.Height - 180
+                Me.TabControl_detal.Height = TABCONTROL_DETAL_HEIGHT_MIN + Me.Height - FORM_HEIGHT_MIN
+                Me.DataGridView_object_detail.Height = TABCONTROL_DETAL_TABLES_HEIGHT_MIN + Me.TabControl_detal.Height - TABCONTROL_DETAL_HEIGHT_MIN
+                Me.DataGridView_event_detals.Height = TABCONTROL_DETAL_TABLES_HEIGHT_MIN + Me.TabControl_detal.Height - TABCONTROL_DETAL_HEIGHT_MIN
+                Me.WebBrowser1.Height = TABCONTROL_DETAL_BROWSER_HEIGHT_MIN + Me.TabControl_detal.Height - TABCONTROL_DETAL_HEIGHT_MIN
+                Me.WebView21.Height = TABCONTROL_DETAL_BROWSER_HEIGHT_MIN + Me.TabControl_detal.Height - TABCONTROL_DETAL_HEIGHT_MIN
             Else
-                Me.TabControl1.Height = 180
+                Me.TabControl1.Height = TABCONTROL1_HEIGHT_MIN
                 Me.DataGridView_collected_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN
                 Me.DataGridView_objects_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN
                 Me.DataGridView_nariad_data.Height = TABCONTROL1_TABLES_HEIGHT_MIN
@@ -350,7 +350,7 @@ Partial Public Class Form_main
                 Me.DataGridView_text_color.Height = TABCONTROL1_TABLES_HEIGHT_MIN
                 Me.DataGridView_notification.Height = TABCONTROL1_TABLES_HEIGHT_MIN
 
-                Me.TabControl_detal.Height = 180
+                Me.TabControl_detal.Height = TABCONTROL_DETAL_HEIGHT_MIN
                 Me.DataGridView_object_detail.Height = TABCONTROL_DETAL_TABLES_HEIGHT_MIN
                 Me.DataGridView_event_detals.Height = TABCONTROL_DETAL_TABLES_HEIGHT_MIN
                 Me.WebBrowser1.Height = TABCONTROL_DETAL_BROWSER_HEIGHT_MIN
@@ -370,16 +370,16 @@ Partial Public Class Form_main
                 Me.TabControl_detal.Width = TABCONTROL_DETAL_WIDTH_MIN + Me.Width - FORM_WIDTH_MIN + shift
                 ' Children keep a 200 px base and gain exactly the width the tab control gained
                 ' over its minimum.
-                Me.DataGridView_object_detail.Width = 200 + Me.TabControl_detal.Width - TABCONTROL_DETAL_WIDTH_MIN
-                Me.DataGridView_event_detals.Width = 200 + Me.TabControl_detal.Width - TABCONTROL_DETAL_WIDTH_MIN
-                Me.WebBrowser1.Width = 200 + Me.TabControl_detal.Width - TABCONTROL_DETAL_WIDTH_MIN
-                Me.WebView21.Width = 200 + Me.TabControl_detal.Width - TABCONTROL_DETAL_WIDTH_MIN
+                Me.DataGridView_object_detail.Width = TABCONTROL_DETAL_TABLES_WIDTH_MIN + Me.TabControl_detal.Width - TABCONTROL_DETAL_WIDTH_MIN
+                Me.DataGridView_event_detals.Width = TABCONTROL_DETAL_TABLES_WIDTH_MIN + Me.TabControl_detal.Width - TABCONTROL_DETAL_WIDTH_MIN
+                Me.WebBrowser1.Width = TABCONTROL_DETAL_BROWSER_WIDTH_MIN + Me.TabControl_detal.Width - TABCONTROL_DETAL_WIDTH_MIN
+                Me.WebView21.Width = TABCONTROL_DETAL_BROWSER_WIDTH_MIN + Me.TabControl_detal.Width - TABCONTROL_DETAL_WIDTH_MIN
             Else
                 Me.TabControl_detal.Width = TABCONTROL_DETAL_WIDTH_MIN + shift
-                Me.DataGridView_object_detail.Width = 200 + shift
-                Me.DataGridView_event_detals.Width = 200 + shift
-                Me.WebBrowser1.Width = 200 + shift
-                Me.WebView21.Width = 200 + shift
+                Me.DataGridView_object_detail.Width = TABCONTROL_DETAL_TABLES_WIDTH_MIN + shift
+                Me.DataGridView_event_detals.Width = TABCONTROL_DETAL_TABLES_WIDTH_MIN + shift
+                Me.WebBrowser1.Width = TABCONTROL_DETAL_BROWSER_WIDTH_MIN + shift
+                Me.WebView21.Width = TABCONTROL_DETAL_BROWSER_WIDTH_MIN + shift
             End If
         Catch ex As Exception
         End Try

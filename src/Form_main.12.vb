@@ -79,7 +79,7 @@ Partial Public Class Form_main
 
     Private Sub CheckBox_map_max_CheckedChanged(sender As Object, e As EventArgs)
         Try
-            TabControl_detal.Location = New Point(4, TABCONTROL_DETAL_Y)
+            TabControl_detal.Location = New Point(TABCONTROL_DETAL_X_MIN, TABCONTROL_DETAL_Y)
             TabControl_detal.Width += 608
             WebBrowser1.Width += 608
             WebView21.Width += 608

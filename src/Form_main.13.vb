@@ -31,7 +31,7 @@ Partial Public Class Form_main
             Try
                 ' The choice is also kept per Windows user under HKEY_CURRENT_USER. This has its
                 ' own Try so a registry failure still lets the interface switch language.
-                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Monitor_MIDALIO", "gui_lang", gui_lang)
+                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\" & MY_REGISTRY_SUBKEY, "gui_lang", gui_lang)
             Catch ex As Exception
             End Try
             ' The lists are emptied before the matching language block refills them. Without this,
@@ -392,13 +392,13 @@ Partial Public Class Form_main
         End Try
     End Sub
     ''' <summary>
-    ''' Widening moves the detail tabs to x = 4; the normal position is x =
+    ''' Widening moves the detail tabs to x = TABCONTROL_DETAL_X_MIN (4); the normal position is x =
     ''' TABCONTROL_DETAL_X_NORMAL (612). The vertical position is always kept.
     ''' </summary>
     Private Sub CheckBox_wide_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_wide.CheckedChanged
         Try
             If CheckBox_wide.Checked Then
-                TabControl_detal.Location = New Point(4, TabControl_detal.Location.Y)
+                TabControl_detal.Location = New Point(TABCONTROL_DETAL_X_MIN, TabControl_detal.Location.Y)
             Else
                 TabControl_detal.Location = New Point(TABCONTROL_DETAL_X_NORMAL, TabControl_detal.Location.Y)
             End If
@@ -413,7 +413,7 @@ Partial Public Class Form_main
     ''' This runs on every index change, including the one made when the language is switched.
     ''' </summary>
     Private Sub ComboBox_map_info_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox_map_info.SelectedIndexChanged
-        Call load_map(False, 0)
+        Call load_map(False, EVENT_DATA)
     End Sub
     ''' <summary>
     ''' The device code list is kept parallel to the object list by position. Both must hold the

@@ -296,7 +296,7 @@ Partial Public Class Form_main
                 DataGridView_collected_data.Columns.Item(1).Width = 150
                 DataGridView_collected_data.Columns.Item(2).Width = 310
                 ' event_id stays in the table for the sort but is hidden.
-                DataGridView_collected_data.Columns.Item(9).Visible = False
+                DataGridView_collected_data.Columns.Item(EVENT_ID_COL).Visible = False
                 collected_data_first = True
             End If
 
@@ -327,7 +327,7 @@ Partial Public Class Form_main
             do_event_replace_color()
             do_event_replace_text()
             elem_anable()
-            load_map(False, 0)
+            load_map(False, EVENT_DATA)
         Catch ex As Exception
         End Try
     End Sub

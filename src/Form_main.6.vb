@@ -49,10 +49,9 @@ Partial Public Class Form_main
             fs.CreateTextFile(f_r_name).Close()
             f = fs.GetFile(f_r_name)
 
-            ' FileSystemObject constants: 8 opens the file for appending and -2 uses the
-            ' system default encoding. All writes below go after whatever CreateTextFile left
-            ' in the file.
-            ts = f.OpenAsTextStream(8S, -2S)
+            ' The file is opened for appending in the system default encoding. All writes below
+            ' go after whatever CreateTextFile left in the file.
+            ts = f.OpenAsTextStream(ForAppending, TristateUseDefault)
 
             ts.Write("<!DOCTYPE html>" & vbCrLf)
             ts.Write("<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf)
@@ -86,7 +85,7 @@ Partial Public Class Form_main
 
             If selection = True Then
 
-                If source = 0 Then
+                If source = EVENT_DATA Then
 
                     ' SelectedCells.Item(0) raises when no cell is selected. The outer Catch
                     ' then drops the rest of the page.
@@ -113,7 +112,7 @@ Partial Public Class Form_main
 
                 End If
 
-                If source = 1 Then
+                If source = REPORT_DATA Then
 
                     data_lat = DataGridView_report(8, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
                     data_lon = DataGridView_report(7, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
@@ -180,7 +179,7 @@ Partial Public Class Form_main
             ' 1 (route) and 3 (one position per object) work only with collected data.
             If ComboBox_map_info.SelectedIndex = 0 Then
 
-                If source = 0 Then
+                If source = EVENT_DATA Then
 
                     Dim sel_row As Integer
                     sel_row = -1
@@ -301,7 +300,7 @@ Partial Public Class Form_main
 
                 End If
 
-                If source = 1 Then
+                If source = REPORT_DATA Then
 
                     data_lon = DataGridView_report(7, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
                     data_lat = DataGridView_report(8, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
@@ -347,7 +346,7 @@ Partial Public Class Form_main
 
             End If
 
-            If ComboBox_map_info.SelectedIndex = 1 And source = 0 Then
+            If ComboBox_map_info.SelectedIndex = 1 And source = EVENT_DATA Then
 
                 Dim pt_count, mv_count As Integer
                 Dim v_poly As Double
@@ -448,7 +447,7 @@ Partial Public Class Form_main
                             ' points therefore gets no FINISH placemark.
                             If mv_count = 0 Then
 
-                                If v_poly >= 2 Then
+                                If v_poly >= SPEED_MIN Then
                                     start_lat = data_lat
                                     start_lon = data_lon
                                     pr_lat = event_time
@@ -457,7 +456,7 @@ Partial Public Class Form_main
 
                             Else
 
-                                If v_poly >= 2 Then
+                                If v_poly >= SPEED_MIN Then
                                     end_lat = data_lat
                                     end_lon = data_lon
 
@@ -470,7 +469,7 @@ Partial Public Class Form_main
                             ' Only points with speed of at least 2 are chained for distance. A
                             ' stop between two moving points is skipped, and the next measured
                             ' segment runs straight from the last moving point before it.
-                            If v_poly >= 2 Then
+                            If v_poly >= SPEED_MIN Then
 
                                 If prev_lat = "" Or prev_lon = "" Then
 
@@ -555,7 +554,7 @@ Partial Public Class Form_main
 
             End If
 
-            If ComboBox_map_info.SelectedIndex = 2 And source = 0 Then
+            If ComboBox_map_info.SelectedIndex = 2 And source = EVENT_DATA Then
 
                 Dim counter As Integer
                 counter = 0
@@ -712,7 +711,7 @@ Partial Public Class Form_main
 
             End If
 
-            If ComboBox_map_info.SelectedIndex = 3 And source = 0 Then
+            If ComboBox_map_info.SelectedIndex = 3 And source = EVENT_DATA Then
 
                 Dim counter As Integer
                 counter = 0
@@ -876,7 +875,7 @@ Partial Public Class Form_main
 
             End If
 
-            If ComboBox_map_info.SelectedIndex = 2 And source = 1 Then
+            If ComboBox_map_info.SelectedIndex = 2 And source = REPORT_DATA Then
 
                 Dim counter As Integer
                 counter = 0

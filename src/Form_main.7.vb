@@ -15,9 +15,9 @@ Partial Public Class Form_main
             f_r_name = fs.GetAbsolutePathName(GOOGLE_FILE)
             fs.CreateTextFile(f_r_name).Close()
             f = fs.GetFile(f_r_name)
-            ' 8 opens the file for appending and -2 writes in the system default ANSI code page,
-            ' so the page is only as readable as that code page allows.
-            ts = f.OpenAsTextStream(8S, -2S)
+            ' The page is written in the system default ANSI code page, so it is only as
+            ' readable as that code page allows.
+            ts = f.OpenAsTextStream(ForAppending, TristateUseDefault)
             ts.Write("<!DOCTYPE html>" & vbCrLf)
             ts.Write("<html>" & vbCrLf)
             ts.Write("<head>" & vbCrLf)
@@ -158,7 +158,7 @@ Partial Public Class Form_main
 
         Try
             If ComboBox_report_type.SelectedIndex = 1 And Not ComboBox_map_info.SelectedIndex = 1 Then 'Loading table  and draw map
-                load_map(True, 1)
+                load_map(True, REPORT_DATA)
             End If
             ' The sensor chart opens only for report type 2 when column 4 holds sensor ids.
             If ComboBox_report_type.SelectedIndex = 2 And DataGridView_report.Columns(4).HeaderText = "sensor_id" Then 'ERA

@@ -59,7 +59,7 @@ Partial Public Class Form_main
                     Dim _da As New MySqlDataAdapter(sql_query_addon, conn)
                     _da.SelectCommand.Parameters.AddWithValue("@from_date", from_date)
                     _da.SelectCommand.Parameters.AddWithValue("@to_date", to_date)
-                    _da.SelectCommand.Parameters.AddWithValue("@event_id", DataGridView_collected_data.Item(9, DataGridView_collected_data.SelectedCells.Item(0).RowIndex).Value.ToString)
+                    _da.SelectCommand.Parameters.AddWithValue("@event_id", DataGridView_collected_data.Item(EVENT_ID_COL, DataGridView_collected_data.SelectedCells.Item(0).RowIndex).Value.ToString)
                     _da.Fill(_table)
                     DataGridView_event_detals.DataSource = _table
                     DataGridView_event_detals.RowHeadersWidth = 30
@@ -84,7 +84,7 @@ Partial Public Class Form_main
                     DataGridView_event_detals.Visible = True
                     DataGridView_object_detail.Visible = False
                     do_detail_color()
-                    load_map(True, 0)
+                    load_map(True, EVENT_DATA)
                 End If
                 'This action for "object_name" only
                 If DataGridView_collected_data.SelectedCells.Item(0).ColumnIndex = 1 Then
@@ -145,7 +145,7 @@ Partial Public Class Form_main
                     Next
                     DataGridView_object_detail.Visible = True
                     DataGridView_event_detals.Visible = False
-                    load_map(True, 0)
+                    load_map(True, EVENT_DATA)
                 End If
                 'This action for make nariad
                 If DataGridView_collected_data.SelectedCells.Item(0).ColumnIndex = 2 And user_profile.nariad = True Then

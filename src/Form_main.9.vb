@@ -510,7 +510,7 @@ Partial Public Class Form_main
                     ' Rows without coordinates or slower than 2 are skipped and do not become the
                     ' previous point. The next segment then runs from the last moving point, so
                     ' stops add no jitter distance.
-                    If (lon <> "" And lat <> "") And speed_val >= 2 Then
+                    If (lon <> "" And lat <> "") And speed_val >= SPEED_MIN Then
                         If (lon_old <> "" And lat_old <> "") Then
                             d1 = calculateDistance(lat_old, lon_old, lat, lon)
                             d2 += d1

@@ -16,7 +16,7 @@ Public Class Form_map
 
                 ' The name resolves against the current directory, and Uri needs this absolute
                 ' path.
-                f_r_name = fs.GetAbsolutePathName("google_API_3_template_.htm")
+                f_r_name = fs.GetAbsolutePathName(Form_main.GOOGLE_FILE_)
                 WebBrowser1.Navigate(New Uri(f_r_name))
 
             End If

@@ -40,7 +40,7 @@ Public Class LoginForm1
             '---
             ' GetValue gives Nothing for a missing value, and also while the key itself is missing, so
             ' If supplies the default.
-            Form_main.gui_lang = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Monitor_MIDALIO", "gui_lang", Nothing), "UA")
+            Form_main.gui_lang = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & Form_main.MY_REGISTRY_SUBKEY, "gui_lang", Nothing), "UA")
             ' Setting SelectedIndex raises SelectedIndexChanged, which relabels the form, builds
             ' the link and writes the value back to the registry. A stored value other than UA, EN
             ' or RU selects nothing, so the designer's Russian texts stay.
@@ -104,7 +104,7 @@ Public Class LoginForm1
                 Form_main.gui_lang = "RU"
             End If
             '---
-            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Monitor_MIDALIO", "gui_lang", Form_main.gui_lang)
+            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\" & Form_main.MY_REGISTRY_SUBKEY, "gui_lang", Form_main.gui_lang)
             '---
             If Form_main.gui_lang = "UA" Then
                 Me.Text = "Авторизація"
