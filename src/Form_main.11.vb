@@ -462,7 +462,7 @@ Partial Public Class Form_main
         Try
             ' Index 0 counts as no account chosen, the same rule that disables Button_add_sum.
             If ComboBox_accounts.SelectedIndex > 0 Then
-                ac = CType(Me.ComboBox_accounts.Text, String)
+                ac = Me.ComboBox_accounts.Text
                 mysqlcomd.Connection = conn
                 mysqlcomd.CommandText = "SELECT account_id, credit FROM accounts where account=@account"
                 mysqlcomd.Parameters.AddWithValue("@account", ac)

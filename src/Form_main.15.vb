@@ -53,7 +53,6 @@ Partial Public Class Form_main
             Return result
         End Function
         Public Shared Function GetBrowserEmulationVersion() As BrowserEmulationVersion
-            Dim result As BrowserEmulationVersion
             Dim val As BrowserEmulationVersion
             val = BrowserEmulationVersion.Default
 
@@ -77,8 +76,7 @@ Partial Public Class Form_main
             Catch
             End Try
 
-            result = val
-            Return result
+            Return val
         End Function
         Public Shared Function SetBrowserEmulationVersion(ByVal BEVersion As BrowserEmulationVersion) As Boolean
             Dim processed As Boolean = False

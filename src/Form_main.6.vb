@@ -400,7 +400,7 @@ Partial Public Class Form_main
                 ' The route is built from the bottom grid row up to the top. The first point
                 ' of the polyline, and the fallback START, therefore come from the last
                 ' matching row. FINISH comes from the highest matching row that is moving.
-                For i = data_len To 0 + 1 Step -1
+                For i = data_len To 1 Step -1
 
                     If DataGridView_collected_data(1, i - 1).Value = obj_name Then
 
@@ -892,7 +892,7 @@ Partial Public Class Form_main
                 ' Row indexes go from Rows.Count - 2 down to 0, so the last grid row is never
                 ' read. Walking upward means the first parking placed, which the map is
                 ' centred on, is the bottom-most one.
-                For i = report_data_len - 1 To 0 + 1 Step -1
+                For i = report_data_len - 1 To 1 Step -1
 
                     data_lon = DataGridView_report(7, i - 1).Value
                     data_lat = DataGridView_report(8, i - 1).Value
@@ -947,7 +947,7 @@ Partial Public Class Form_main
                         If counter > MAX_BAL Then
                             ' This loop runs with Step -1, so it is stopped by setting i to
                             ' the lower bound instead. Next then steps below 1.
-                            i = 0 + 1
+                            i = 1
                         End If
 
                     End If

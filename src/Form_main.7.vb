@@ -190,8 +190,6 @@ Partial Public Class Form_main
                 ds_2.Tables("table").DefaultView.Sort = "date"
                 'Chart
 
-                Dim g_name = sensor_name
-
                 ' Series and areas are cleared so repeated clicks rebuild one chart instead of
                 ' stacking series.
                 Form_sensor_detals.Chart1.Series.Clear()
@@ -204,7 +202,7 @@ Partial Public Class Form_main
 
                 Dim Series1 As New DataVisualization.Charting.Series
                 Series1.ChartArea = "Default"
-                Series1.Name = g_name
+                Series1.Name = sensor_name
                 Series1.ChartType = DataVisualization.Charting.SeriesChartType.Line
                 ' Indexed X places points evenly by order, so time gaps between readings are not
                 ' shown to scale.
@@ -216,8 +214,8 @@ Partial Public Class Form_main
                 Form_sensor_detals.Chart1.Series.Add(Series1)
 
                 ' "date" and "data" must match the column aliases in the query.
-                Form_sensor_detals.Chart1.Series(g_name).XValueMember = "date"
-                Form_sensor_detals.Chart1.Series(g_name).YValueMembers = "data"
+                Form_sensor_detals.Chart1.Series(sensor_name).XValueMember = "date"
+                Form_sensor_detals.Chart1.Series(sensor_name).YValueMembers = "data"
 
                 Form_sensor_detals.Chart1.DataSource = ds_2.Tables("table")
                 Form_sensor_detals.DataGridView_sensor_detals.DataSource = ds_2.Tables("table")
