@@ -5,41 +5,41 @@ Partial Public Class Form_main
 
         ' Static means the value is set on the first call only and then kept between calls. It
         ' is the zoom argument of every setCenter written below.
-        Static a_map As Integer = 10
+        Static map_zoom As Integer = 10
 
         Try
 
-            Dim data_lat, data_lon As String
+            Dim data_lon, data_lat As String
 
-            data_lat = ""
             data_lon = ""
+            data_lat = ""
 
-            Dim end_lat, end_lon, start_lat, start_lon, obj_name As String
+            Dim end_lon, end_lat, start_lon, start_lat, obj_name As String
 
-            end_lat = ""
             end_lon = ""
-            start_lat = ""
+            end_lat = ""
             start_lon = ""
+            start_lat = ""
             obj_name = ""
 
-            Dim event_type, event_time, pr_lon, pr_lat, speed, direction, satellites, accuracy As String
+            Dim event_type, event_time, finish_time, start_time, speed, direction, satellites, accuracy As String
 
-            Dim prev_lat, prev_lon As String
+            Dim prev_lon, prev_lat As String
 
-            prev_lat = ""
             prev_lon = ""
+            prev_lat = ""
 
             Dim prev_v, total_len As Double
 
             prev_v = 0
             total_len = 0
 
-            Dim FD_QUERY As String
+            Dim balloon_content As String
 
-            FD_QUERY = ""
+            balloon_content = ""
 
-            pr_lon = ""
-            pr_lat = ""
+            finish_time = ""
+            start_time = ""
 
             Map_Clear()
 
@@ -59,7 +59,7 @@ Partial Public Class Form_main
             ts.Write("<head>" & vbCrLf)
 
             ' Only "UA", "RU" and "EN" write text. Any other gui_lang value gives no title and
-            ' no myHtml line in the click handler, and FD_QUERY keeps its previous value.
+            ' no myHtml line in the click handler, and balloon_content keeps its previous value.
             If gui_lang = "UA" Then
                 ts.Write("<title>Відображення даних на карті</title>" & vbCrLf)
             End If
@@ -89,10 +89,10 @@ Partial Public Class Form_main
 
                     ' SelectedCells.Item(0) raises when no cell is selected. The outer Catch
                     ' then drops the rest of the page.
-                    data_lat = DataGridView_collected_data(3, DataGridView_collected_data.SelectedCells.Item(0).RowIndex).Value.ToString
-                    data_lon = DataGridView_collected_data(4, DataGridView_collected_data.SelectedCells.Item(0).RowIndex).Value.ToString
+                    data_lon = DataGridView_collected_data(3, DataGridView_collected_data.SelectedCells.Item(0).RowIndex).Value.ToString
+                    data_lat = DataGridView_collected_data(4, DataGridView_collected_data.SelectedCells.Item(0).RowIndex).Value.ToString
 
-                    If data_lat = "" Or data_lon = "" Then
+                    If data_lon = "" Or data_lat = "" Then
 
                         ' The loop does not stop at the first match. If several rows in
                         ' DataGridView_objects_data have the same name, the coordinates from
@@ -101,8 +101,8 @@ Partial Public Class Form_main
 
                             If row.IsNewRow = False Then
                                 If DataGridView_objects_data(1, row.Index).Value.Equals(DataGridView_collected_data(1, DataGridView_collected_data.SelectedCells.Item(0).RowIndex).Value) Then
-                                    data_lat = DataGridView_objects_data(7, row.Index).Value.ToString
-                                    data_lon = DataGridView_objects_data(8, row.Index).Value.ToString
+                                    data_lon = DataGridView_objects_data(7, row.Index).Value.ToString
+                                    data_lat = DataGridView_objects_data(8, row.Index).Value.ToString
 
                                 End If
                             End If
@@ -114,25 +114,24 @@ Partial Public Class Form_main
 
                 If source = REPORT_DATA Then
 
-                    data_lat = DataGridView_report(8, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
-                    data_lon = DataGridView_report(7, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
+                    data_lon = DataGridView_report(8, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
+                    data_lat = DataGridView_report(7, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
 
                 End If
 
             End If
 
-            If data_lat = "" Or data_lon = "" Then
+            If data_lon = "" Or data_lat = "" Then
 
                 ' Used when nothing is selected or the selected row has no coordinates. The
                 ' two numbers are written in the same order as the GeoPoint calls below.
-                ts.Write("map.setCenter(new YMaps.GeoPoint(" & "30.4291,50.4544 ), " & a_map & ", YMaps.MapType.MAP);" & vbCrLf)
+                ts.Write("map.setCenter(new YMaps.GeoPoint(" & "30.4291,50.4544 ), " & map_zoom & ", YMaps.MapType.MAP);" & vbCrLf)
 
             Else
 
-                ' The GeoPoint gets the value named data_lat first. Google_Balun,
-                ' Google_Circle, Map_Center, add_Poly and calculateDistance are all called
-                ' with the data_lon value first. Keep both orders if either side changes.
-                ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & "), " & a_map & ", YMaps.MapType.MAP);" & vbCrLf)
+                ' The GeoPoint takes the longitude first. Google_Balun, Google_Circle,
+                ' Map_Center, add_Poly and calculateDistance take the latitude first.
+                ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & "), " & map_zoom & ", YMaps.MapType.MAP);" & vbCrLf)
 
             End If
 
@@ -215,8 +214,8 @@ Partial Public Class Form_main
 
                     If sel_row > -1 Then
 
-                        data_lat = DataGridView_collected_data(3, sel_row).Value.ToString
-                        data_lon = DataGridView_collected_data(4, sel_row).Value.ToString
+                        data_lon = DataGridView_collected_data(3, sel_row).Value.ToString
+                        data_lat = DataGridView_collected_data(4, sel_row).Value.ToString
 
                         event_time = DataGridView_collected_data(0, sel_row).Value.ToString
                         obj_name = DataGridView_collected_data(1, sel_row).Value.ToString
@@ -231,66 +230,66 @@ Partial Public Class Form_main
                         ' When the position comes from DataGridView_objects_data instead of
                         ' the row, the balloon leaves out speed, direction, satellites and
                         ' accuracy. No accuracy circle is drawn.
-                        If data_lat = "" Or data_lon = "" Then
+                        If data_lon = "" Or data_lat = "" Then
 
                             For Each row As DataGridViewRow In DataGridView_objects_data.Rows
                                 If row.IsNewRow = False Then
                                     If DataGridView_objects_data(1, row.Index).Value.Equals(obj_name) = True Then
-                                        data_lat = DataGridView_objects_data(7, row.Index).Value.ToString
-                                        data_lon = DataGridView_objects_data(8, row.Index).Value.ToString
+                                        data_lon = DataGridView_objects_data(7, row.Index).Value.ToString
+                                        data_lat = DataGridView_objects_data(8, row.Index).Value.ToString
                                     End If
                                 End If
                             Next
 
 
-                            If data_lat = "" Or data_lon = "" Then
+                            If data_lon = "" Or data_lat = "" Then
 
                             Else
-                                ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & ");" & vbCrLf)
+                                ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & ");" & vbCrLf)
                                 ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                                 If gui_lang = "UA" Then
-                                    FD_QUERY = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type
+                                    balloon_content = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type
                                 End If
 
                                 If gui_lang = "RU" Then
-                                    FD_QUERY = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type
+                                    balloon_content = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type
                                 End If
 
                                 If gui_lang = "EN" Then
-                                    FD_QUERY = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type
+                                    balloon_content = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type
                                 End If
 
-                                ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                                ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                                 ts.Write("map.addOverlay(placemark);" & vbCrLf)
-                                Google_Balun(data_lon, data_lat, obj_name, FD_QUERY, True, True)
+                                Google_Balun(data_lat, data_lon, obj_name, balloon_content, True, True)
 
                             End If
 
                         Else
 
-                            ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & ");" & vbCrLf)
+                            ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & ");" & vbCrLf)
                             ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                             If gui_lang = "UA" Then
-                                FD_QUERY = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type & "<br>Швидкість: " & speed & " км/г" & "<br>Напрямок: " & direction & " градусів" & "<br>Кількість супутників: " & satellites & "<br>Точність: " & accuracy & " м"
+                                balloon_content = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type & "<br>Швидкість: " & speed & " км/г" & "<br>Напрямок: " & direction & " градусів" & "<br>Кількість супутників: " & satellites & "<br>Точність: " & accuracy & " м"
                             End If
 
                             If gui_lang = "RU" Then
-                                FD_QUERY = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type & "<br>Скорость: " & speed & " км/ч" & "<br>Направление: " & direction & " градусов" & "<br>Количество спутников: " & satellites & "<br>Точность: " & accuracy & " м"
+                                balloon_content = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type & "<br>Скорость: " & speed & " км/ч" & "<br>Направление: " & direction & " градусов" & "<br>Количество спутников: " & satellites & "<br>Точность: " & accuracy & " м"
                             End If
 
                             If gui_lang = "EN" Then
-                                FD_QUERY = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type & "<br>Speed: " & speed & " km/h" & "<br>Direction: " & direction & " degree" & "<br>Number of satellites: " & satellites & "<br>Accurancy: " & accuracy & " m"
+                                balloon_content = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type & "<br>Speed: " & speed & " km/h" & "<br>Direction: " & direction & " degree" & "<br>Number of satellites: " & satellites & "<br>Accurancy: " & accuracy & " m"
                             End If
 
-                            ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                            ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                             ts.Write("map.addOverlay(placemark);" & vbCrLf)
-                            Google_Balun(data_lon, data_lat, obj_name, FD_QUERY, True, True)
+                            Google_Balun(data_lat, data_lon, obj_name, balloon_content, True, True)
 
                             ' The accuracy circle is drawn only when column 11 has a value.
                             If Not accuracy.Equals("") Then
-                                Google_Circle(data_lon, data_lat, accuracy)
+                                Google_Circle(data_lat, data_lon, accuracy)
                             End If
 
                         End If
@@ -302,8 +301,8 @@ Partial Public Class Form_main
 
                 If source = REPORT_DATA Then
 
-                    data_lon = DataGridView_report(7, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
-                    data_lat = DataGridView_report(8, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
+                    data_lat = DataGridView_report(7, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
+                    data_lon = DataGridView_report(8, DataGridView_report.SelectedCells.Item(0).RowIndex).Value
 
                     obj_name = DataGridView_report(0, DataGridView_report.SelectedCells.Item(0).RowIndex).Value.ToString
                     event_type = DataGridView_report(1, DataGridView_report.SelectedCells.Item(0).RowIndex).Value.ToString
@@ -319,26 +318,26 @@ Partial Public Class Form_main
                         satellites = DataGridView_report(4, DataGridView_report.SelectedCells.Item(0).RowIndex).Value.ToString
                     End If
 
-                    If Not (data_lat = "" Or data_lon = "") Then
+                    If Not (data_lon = "" Or data_lat = "") Then
 
-                        ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & ");" & vbCrLf)
+                        ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & ");" & vbCrLf)
                         ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                         If gui_lang = "UA" Then
-                            FD_QUERY = "Об'єкт: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Інтервал: " & satellites
+                            balloon_content = "Об'єкт: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Інтервал: " & satellites
                         End If
 
                         If gui_lang = "RU" Then
-                            FD_QUERY = "Объект: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Интервал: " & satellites
+                            balloon_content = "Объект: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Интервал: " & satellites
                         End If
 
                         If gui_lang = "EN" Then
-                            FD_QUERY = "Object: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Interval: " & satellites
+                            balloon_content = "Object: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Interval: " & satellites
                         End If
 
-                        ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                        ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                         ts.Write("map.addOverlay(placemark);" & vbCrLf)
-                        Google_Balun(data_lon, data_lat, obj_name, FD_QUERY, True, True)
+                        Google_Balun(data_lat, data_lon, obj_name, balloon_content, True, True)
 
                     End If
 
@@ -405,8 +404,8 @@ Partial Public Class Form_main
                     If DataGridView_collected_data(1, i - 1).Value = obj_name Then
 
 
-                        data_lat = DataGridView_collected_data(3, i - 1).Value.ToString
-                        data_lon = DataGridView_collected_data(4, i - 1).Value.ToString
+                        data_lon = DataGridView_collected_data(3, i - 1).Value.ToString
+                        data_lat = DataGridView_collected_data(4, i - 1).Value.ToString
 
                         event_time = DataGridView_collected_data(0, i - 1).Value.ToString
 
@@ -421,22 +420,22 @@ Partial Public Class Form_main
                             v_poly = CDbl(speed)
                         End If
 
-                        If data_lat = "" Or data_lon = "" Then
+                        If data_lon = "" Or data_lat = "" Then
 
                         Else
 
-                            add_Poly(data_lon, data_lat)
+                            add_Poly(data_lat, data_lon)
 
                             ' Only the first point is written without a leading comma, which
                             ' keeps the JavaScript array valid. After that pt_count serves
                             ' only as this flag.
                             If pt_count = 0 Then
-                                ts.Write("new YMaps.GeoPoint(" & MapNumber(data_lat) & ", " & MapNumber(data_lon) & ")" & vbCrLf)
-                                start_lat = data_lat
+                                ts.Write("new YMaps.GeoPoint(" & MapNumber(data_lon) & ", " & MapNumber(data_lat) & ")" & vbCrLf)
                                 start_lon = data_lon
-                                pr_lat = event_time
+                                start_lat = data_lat
+                                start_time = event_time
                             Else
-                                ts.Write("," & "new YMaps.GeoPoint(" & MapNumber(data_lat) & ", " & MapNumber(data_lon) & ")" & vbCrLf)
+                                ts.Write("," & "new YMaps.GeoPoint(" & MapNumber(data_lon) & ", " & MapNumber(data_lat) & ")" & vbCrLf)
                             End If
 
                             pt_count = 1
@@ -448,19 +447,19 @@ Partial Public Class Form_main
                             If mv_count = 0 Then
 
                                 If v_poly >= SPEED_MIN Then
-                                    start_lat = data_lat
                                     start_lon = data_lon
-                                    pr_lat = event_time
+                                    start_lat = data_lat
+                                    start_time = event_time
                                     mv_count = 1
                                 End If
 
                             Else
 
                                 If v_poly >= SPEED_MIN Then
-                                    end_lat = data_lat
                                     end_lon = data_lon
+                                    end_lat = data_lat
 
-                                    pr_lon = event_time
+                                    finish_time = event_time
 
                                 End If
 
@@ -471,16 +470,16 @@ Partial Public Class Form_main
                             ' segment runs straight from the last moving point before it.
                             If v_poly >= SPEED_MIN Then
 
-                                If prev_lat = "" Or prev_lon = "" Then
+                                If prev_lon = "" Or prev_lat = "" Then
 
                                 Else
-                                    prev_v = calculateDistance(CDbl(prev_lon), CDbl(prev_lat), CDbl(data_lon), CDbl(data_lat))
+                                    prev_v = calculateDistance(CDbl(prev_lat), CDbl(prev_lon), CDbl(data_lat), CDbl(data_lon))
                                     total_len = total_len + prev_v
 
                                 End If
 
-                                prev_lat = data_lat
                                 prev_lon = data_lon
+                                prev_lat = data_lat
 
                             End If
 
@@ -494,61 +493,61 @@ Partial Public Class Form_main
 
                 ts.Write("map.addOverlay(polyline);" & vbCrLf)
 
-                If start_lat = "" Or start_lon = "" Then
+                If start_lon = "" Or start_lat = "" Then
                 Else
 
-                    ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(start_lat) & "," & MapNumber(start_lon) & ");" & vbCrLf)
+                    ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(start_lon) & "," & MapNumber(start_lat) & ");" & vbCrLf)
                     ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[1]});" & vbCrLf)
 
                     If gui_lang = "UA" Then
-                        FD_QUERY = "СТАРТ<br>Час: " & pr_lat & "<br>Об'єкт: " & obj_name
+                        balloon_content = "СТАРТ<br>Час: " & start_time & "<br>Об'єкт: " & obj_name
                     End If
 
                     If gui_lang = "RU" Then
-                        FD_QUERY = "СТАРТ<br>Время: " & pr_lat & "<br>Объект: " & obj_name
+                        balloon_content = "СТАРТ<br>Время: " & start_time & "<br>Объект: " & obj_name
                     End If
 
                     If gui_lang = "EN" Then
-                        FD_QUERY = "START<br>Time: " & pr_lat & "<br>Object: " & obj_name
+                        balloon_content = "START<br>Time: " & start_time & "<br>Object: " & obj_name
                     End If
 
-                    ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                    ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                     ts.Write("map.addOverlay(placemark);" & vbCrLf)
 
-                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(start_lat) & "," & MapNumber(start_lon) & "), " & a_map & ", YMaps.MapType.MAP);" & vbCrLf)
-                    Google_Balun(start_lon, start_lat, obj_name, FD_QUERY, False, True)
+                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(start_lon) & "," & MapNumber(start_lat) & "), " & map_zoom & ", YMaps.MapType.MAP);" & vbCrLf)
+                    Google_Balun(start_lat, start_lon, obj_name, balloon_content, False, True)
 
                 End If
 
-                If end_lat = "" Or end_lon = "" Then
+                If end_lon = "" Or end_lat = "" Then
                 Else
 
-                    ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(end_lat) & "," & MapNumber(end_lon) & ");" & vbCrLf)
+                    ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(end_lon) & "," & MapNumber(end_lat) & ");" & vbCrLf)
                     ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                     If gui_lang = "UA" Then
                         ' The balloon divides the sum by 1000 and labels it km, so
                         ' calculateDistance results are added as metres. A total_len of 12340
                         ' shows as 12.3, or 12,3 under a culture with a decimal comma.
-                        FD_QUERY = "ФІНІШ<br>Час: " & pr_lon & "<br>Об'єкт: " & obj_name & "<br>Довжина маршруту: " & Format((total_len / 1000), "0.0") & " км "
+                        balloon_content = "ФІНІШ<br>Час: " & finish_time & "<br>Об'єкт: " & obj_name & "<br>Довжина маршруту: " & Format((total_len / 1000), "0.0") & " км "
                     End If
 
                     If gui_lang = "RU" Then
-                        FD_QUERY = "ФИНИШ<br>Время: " & pr_lon & "<br>Объект: " & obj_name & "<br>Длина маршрута: " & Format((total_len / 1000), "0.0") & " км "
+                        balloon_content = "ФИНИШ<br>Время: " & finish_time & "<br>Объект: " & obj_name & "<br>Длина маршрута: " & Format((total_len / 1000), "0.0") & " км "
                     End If
 
                     If gui_lang = "EN" Then
-                        FD_QUERY = "FINISH<br>Time: " & pr_lon & "<br>Object: " & obj_name & "<br>Length of the route: " & Format((total_len / 1000), "0.0") & " km "
+                        balloon_content = "FINISH<br>Time: " & finish_time & "<br>Object: " & obj_name & "<br>Length of the route: " & Format((total_len / 1000), "0.0") & " km "
                     End If
 
-                    ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                    ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                     ts.Write("map.addOverlay(placemark);" & vbCrLf)
 
                     ' This setCenter is written after the START one in the same callback, so
                     ' when both points exist the map opens on FINISH. Every setCenter in the
                     ' mode blocks also overrides the initial one written before the controls.
-                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(end_lat) & "," & MapNumber(end_lon) & "), " & a_map & ", YMaps.MapType.MAP);" & vbCrLf)
-                    Google_Balun(end_lon, end_lat, obj_name, FD_QUERY, False, True)
+                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(end_lon) & "," & MapNumber(end_lat) & "), " & map_zoom & ", YMaps.MapType.MAP);" & vbCrLf)
+                    Google_Balun(end_lat, end_lon, obj_name, balloon_content, False, True)
 
                 End If
 
@@ -590,8 +589,8 @@ Partial Public Class Form_main
 
                     If select_acc.Equals("") Or select_acc.Equals(obj_name) Then
 
-                        data_lat = DataGridView_collected_data(3, i - 1).Value.ToString
-                        data_lon = DataGridView_collected_data(4, i - 1).Value.ToString
+                        data_lon = DataGridView_collected_data(3, i - 1).Value.ToString
+                        data_lat = DataGridView_collected_data(4, i - 1).Value.ToString
 
                         event_time = DataGridView_collected_data(0, i - 1).Value.ToString
 
@@ -602,14 +601,14 @@ Partial Public Class Form_main
 
                         satellites = DataGridView_collected_data(7, i - 1).Value.ToString
 
-                        If data_lat = "" Or data_lon = "" Then
+                        If data_lon = "" Or data_lat = "" Then
 
                             For Each row As DataGridViewRow In DataGridView_objects_data.Rows
 
                                 If row.IsNewRow = False Then
                                     If DataGridView_objects_data(1, row.Index).Value.Equals(obj_name) Then
-                                        data_lat = DataGridView_objects_data(7, row.Index).Value.ToString
-                                        data_lon = DataGridView_objects_data(8, row.Index).Value.ToString
+                                        data_lon = DataGridView_objects_data(7, row.Index).Value.ToString
+                                        data_lat = DataGridView_objects_data(8, row.Index).Value.ToString
 
                                     End If
                                 End If
@@ -617,36 +616,36 @@ Partial Public Class Form_main
                             Next
 
 
-                            If data_lat = "" Or data_lon = "" Then
+                            If data_lon = "" Or data_lat = "" Then
 
                             Else
 
-                                ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & ");" & vbCrLf)
+                                ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & ");" & vbCrLf)
                                 ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                                 If gui_lang = "UA" Then
-                                    FD_QUERY = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type
+                                    balloon_content = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type
                                 End If
 
                                 If gui_lang = "RU" Then
-                                    FD_QUERY = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type
+                                    balloon_content = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type
                                 End If
 
                                 If gui_lang = "EN" Then
-                                    FD_QUERY = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type
+                                    balloon_content = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type
                                 End If
 
-                                ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                                ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                                 ts.Write("map.addOverlay(placemark);" & vbCrLf)
-                                Google_Balun(data_lon, data_lat, obj_name, FD_QUERY, False, False)
+                                Google_Balun(data_lat, data_lon, obj_name, balloon_content, False, False)
 
                                 If counter = 0 Then
-                                    start_lat = data_lat
                                     start_lon = data_lon
+                                    start_lat = data_lat
 
                                 Else
-                                    end_lat = data_lat
                                     end_lon = data_lon
+                                    end_lat = data_lat
                                 End If
 
                                 counter = counter + 1
@@ -661,32 +660,32 @@ Partial Public Class Form_main
                             End If
 
                         Else
-                            ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & ");" & vbCrLf)
+                            ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & ");" & vbCrLf)
                             ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                             If gui_lang = "UA" Then
-                                FD_QUERY = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type & "<br>Швидкість: " & speed & " км/г" & "<br>Напрямок: " & direction & " градусів" & "<br>Кількість супутників: " & satellites
+                                balloon_content = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type & "<br>Швидкість: " & speed & " км/г" & "<br>Напрямок: " & direction & " градусів" & "<br>Кількість супутників: " & satellites
                             End If
 
                             If gui_lang = "RU" Then
-                                FD_QUERY = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type & "<br>Скорость: " & speed & " км/ч" & "<br>Направление: " & direction & " градусов" & "<br>Количество спутников: " & satellites
+                                balloon_content = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type & "<br>Скорость: " & speed & " км/ч" & "<br>Направление: " & direction & " градусов" & "<br>Количество спутников: " & satellites
                             End If
 
                             If gui_lang = "EN" Then
-                                FD_QUERY = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type & "<br>Speed: " & speed & " km/h" & "<br>Direction: " & direction & " degree" & "<br>Number of satellites: " & satellites
+                                balloon_content = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type & "<br>Speed: " & speed & " km/h" & "<br>Direction: " & direction & " degree" & "<br>Number of satellites: " & satellites
                             End If
 
-                            ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                            ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                             ts.Write("map.addOverlay(placemark);" & vbCrLf)
-                            Google_Balun(data_lon, data_lat, obj_name, FD_QUERY, False, False)
+                            Google_Balun(data_lat, data_lon, obj_name, balloon_content, False, False)
 
                             If counter = 0 Then
-                                start_lat = data_lat
                                 start_lon = data_lon
+                                start_lat = data_lat
 
                             Else
-                                end_lat = data_lat
                                 end_lon = data_lon
+                                end_lat = data_lat
                             End If
 
                             counter = counter + 1
@@ -701,11 +700,11 @@ Partial Public Class Form_main
 
                 Next
 
-                If start_lat = "" Or start_lon = "" Then
+                If start_lon = "" Or start_lat = "" Then
                 Else
 
-                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(start_lat) & "," & MapNumber(start_lon) & "), " & a_map & ", YMaps.MapType.MAP);" & vbCrLf)
-                    Map_Center(start_lon, start_lat)
+                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(start_lon) & "," & MapNumber(start_lat) & "), " & map_zoom & ", YMaps.MapType.MAP);" & vbCrLf)
+                    Map_Center(start_lat, start_lon)
 
                 End If
 
@@ -738,8 +737,8 @@ Partial Public Class Form_main
 
                                 If select_acc.Equals(obj_name) Then
 
-                                    data_lat = DataGridView_collected_data(3, i - 1).Value.ToString
-                                    data_lon = DataGridView_collected_data(4, i - 1).Value.ToString
+                                    data_lon = DataGridView_collected_data(3, i - 1).Value.ToString
+                                    data_lat = DataGridView_collected_data(4, i - 1).Value.ToString
 
                                     event_time = DataGridView_collected_data(0, i - 1).Value.ToString
                                     obj_name = DataGridView_collected_data(1, i - 1).Value.ToString
@@ -753,38 +752,38 @@ Partial Public Class Form_main
 
                                     accuracy = DataGridView_collected_data(11, i - 1).Value.ToString
 
-                                    If Not (data_lat = "" Or data_lon = "") Then
+                                    If Not (data_lon = "" Or data_lat = "") Then
 
-                                        ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & ");" & vbCrLf)
+                                        ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & ");" & vbCrLf)
                                         ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                                         If gui_lang = "UA" Then
-                                            FD_QUERY = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type & "<br>Швидкість: " & speed & " км/г" & "<br>Напрямок: " & direction & " градусів" & "<br>Кількість супутників: " & satellites & "<br>Точність: " & accuracy & " м"
+                                            balloon_content = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type & "<br>Швидкість: " & speed & " км/г" & "<br>Напрямок: " & direction & " градусів" & "<br>Кількість супутників: " & satellites & "<br>Точність: " & accuracy & " м"
                                         End If
 
                                         If gui_lang = "RU" Then
-                                            FD_QUERY = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type & "<br>Скорость: " & speed & " км/ч" & "<br>Направление: " & direction & " градусов" & "<br>Количество спутников: " & satellites & "<br>Точность: " & accuracy & " м"
+                                            balloon_content = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type & "<br>Скорость: " & speed & " км/ч" & "<br>Направление: " & direction & " градусов" & "<br>Количество спутников: " & satellites & "<br>Точность: " & accuracy & " м"
                                         End If
 
                                         If gui_lang = "EN" Then
-                                            FD_QUERY = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type & "<br>Speed: " & speed & " km/h" & "<br>Direction: " & direction & " degree" & "<br>Number of satellites: " & satellites & "<br>Accurancy: " & accuracy & " m"
+                                            balloon_content = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type & "<br>Speed: " & speed & " km/h" & "<br>Direction: " & direction & " degree" & "<br>Number of satellites: " & satellites & "<br>Accurancy: " & accuracy & " m"
                                         End If
 
-                                        ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                                        ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                                         ts.Write("map.addOverlay(placemark);" & vbCrLf)
-                                        Google_Balun(data_lon, data_lat, obj_name, FD_QUERY, False, False)
+                                        Google_Balun(data_lat, data_lon, obj_name, balloon_content, False, False)
 
                                         If Not accuracy.Equals("") Then
-                                            Google_Circle(data_lon, data_lat, accuracy)
+                                            Google_Circle(data_lat, data_lon, accuracy)
                                         End If
 
                                         If counter = 0 Then
-                                            start_lat = data_lat
                                             start_lon = data_lon
+                                            start_lat = data_lat
 
                                         Else
-                                            end_lat = data_lat
                                             end_lon = data_lon
+                                            end_lat = data_lat
                                         End If
 
                                         counter = counter + 1
@@ -798,43 +797,43 @@ Partial Public Class Form_main
                                         For Each row2 As DataGridViewRow In DataGridView_objects_data.Rows
                                             If row2.IsNewRow = False Then
                                                 If DataGridView_objects_data(1, row2.Index).Value.Equals(obj_name) Then
-                                                    data_lat = DataGridView_objects_data(7, row2.Index).Value.ToString
-                                                    data_lon = DataGridView_objects_data(8, row2.Index).Value.ToString
+                                                    data_lon = DataGridView_objects_data(7, row2.Index).Value.ToString
+                                                    data_lat = DataGridView_objects_data(8, row2.Index).Value.ToString
                                                 End If
                                             End If
 
                                         Next
 
 
-                                        If data_lat = "" Or data_lon = "" Then
+                                        If data_lon = "" Or data_lat = "" Then
 
                                         Else
-                                            ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & ");" & vbCrLf)
+                                            ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & ");" & vbCrLf)
                                             ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                                             If gui_lang = "UA" Then
-                                                FD_QUERY = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type
+                                                balloon_content = "Час: " & event_time & "<br>Об'єкт: " & obj_name & "<br>Подія: " & event_type
                                             End If
 
                                             If gui_lang = "RU" Then
-                                                FD_QUERY = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type
+                                                balloon_content = "Время: " & event_time & "<br>Объект: " & obj_name & "<br>Событие: " & event_type
                                             End If
 
                                             If gui_lang = "EN" Then
-                                                FD_QUERY = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type
+                                                balloon_content = "Time: " & event_time & "<br>Object: " & obj_name & "<br>Event: " & event_type
                                             End If
 
-                                            ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                                            ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                                             ts.Write("map.addOverlay(placemark);" & vbCrLf)
-                                            Google_Balun(data_lon, data_lat, obj_name, FD_QUERY, False, False)
+                                            Google_Balun(data_lat, data_lon, obj_name, balloon_content, False, False)
 
                                             If counter = 0 Then
-                                                start_lat = data_lat
                                                 start_lon = data_lon
+                                                start_lat = data_lat
 
                                             Else
-                                                end_lat = data_lat
                                                 end_lon = data_lon
+                                                end_lat = data_lat
                                             End If
 
                                             counter = counter + 1
@@ -866,10 +865,10 @@ Partial Public Class Form_main
 
                 Next
 
-                If start_lat = "" Or start_lon = "" Then
+                If start_lon = "" Or start_lat = "" Then
                 Else
 
-                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(start_lat) & "," & MapNumber(start_lon) & "), " & a_map & ", YMaps.MapType.MAP);" & vbCrLf)
+                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(start_lon) & "," & MapNumber(start_lat) & "), " & map_zoom & ", YMaps.MapType.MAP);" & vbCrLf)
 
                 End If
 
@@ -884,8 +883,8 @@ Partial Public Class Form_main
 
                 report_data_len = DataGridView_report.Rows.Count
 
-                start_lat = ""
                 start_lon = ""
+                start_lat = ""
 
                 Dim i As Integer
 
@@ -894,8 +893,8 @@ Partial Public Class Form_main
                 ' centred on, is the bottom-most one.
                 For i = report_data_len - 1 To 1 Step -1
 
-                    data_lon = DataGridView_report(7, i - 1).Value
-                    data_lat = DataGridView_report(8, i - 1).Value
+                    data_lat = DataGridView_report(7, i - 1).Value
+                    data_lon = DataGridView_report(8, i - 1).Value
 
                     obj_name = DataGridView_report(0, i - 1).Value
                     event_type = DataGridView_report(1, i - 1).Value
@@ -912,34 +911,34 @@ Partial Public Class Form_main
                     ' Not binds tighter than And in Visual Basic. A row is drawn only when
                     ' both coordinates are present and its type is exactly "Стоянка" or
                     ' "Parking".
-                    If Not (data_lat = "" Or data_lon = "") And (event_type = "Стоянка" Or event_type = "Parking") Then
+                    If Not (data_lon = "" Or data_lat = "") And (event_type = "Стоянка" Or event_type = "Parking") Then
 
-                        ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lat) & "," & MapNumber(data_lon) & ");" & vbCrLf)
+                        ts.Write("var point=new YMaps.GeoPoint(" & MapNumber(data_lon) & "," & MapNumber(data_lat) & ");" & vbCrLf)
                         ts.Write("var placemark = new YMaps.Placemark(point, {style:styleKeys[11]});" & vbCrLf)
 
                         If gui_lang = "UA" Then
-                            FD_QUERY = "Об'єкт: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Інтервал: " & satellites
+                            balloon_content = "Об'єкт: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Інтервал: " & satellites
                         End If
 
                         If gui_lang = "RU" Then
-                            FD_QUERY = "Объект: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Интервал: " & satellites
+                            balloon_content = "Объект: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Интервал: " & satellites
                         End If
 
                         If gui_lang = "EN" Then
-                            FD_QUERY = "Object: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Interval: " & satellites
+                            balloon_content = "Object: " & obj_name & "<br>" & event_type & ": " & event_time & " - " & direction & "<br>Interval: " & satellites
                         End If
 
-                        ts.Write("placemark.setBalloonContent(""" & BalloonText(FD_QUERY) & " "") ;" & vbCrLf)
+                        ts.Write("placemark.setBalloonContent(""" & BalloonText(balloon_content) & " "") ;" & vbCrLf)
                         ts.Write("map.addOverlay(placemark);" & vbCrLf)
-                        Google_Balun(data_lon, data_lat, obj_name, FD_QUERY, False, False)
+                        Google_Balun(data_lat, data_lon, obj_name, balloon_content, False, False)
 
                         If counter = 0 Then
-                            start_lat = data_lat
                             start_lon = data_lon
+                            start_lat = data_lat
 
                         Else
-                            end_lat = data_lat
                             end_lon = data_lon
+                            end_lat = data_lat
                         End If
 
                         counter = counter + 1
@@ -954,11 +953,11 @@ Partial Public Class Form_main
 
                 Next
 
-                If start_lat = "" Or start_lon = "" Then
+                If start_lon = "" Or start_lat = "" Then
                 Else
 
-                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(start_lat) & "," & MapNumber(start_lon) & "), " & a_map & ", YMaps.MapType.MAP);" & vbCrLf)
-                    Map_Center(start_lon, start_lat)
+                    ts.Write("map.setCenter(new YMaps.GeoPoint(" & MapNumber(start_lon) & "," & MapNumber(start_lat) & "), " & map_zoom & ", YMaps.MapType.MAP);" & vbCrLf)
+                    Map_Center(start_lat, start_lon)
 
                 End If
 
