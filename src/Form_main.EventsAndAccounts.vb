@@ -94,7 +94,7 @@ Partial Public Class Form_main
             Dim sql_query_line_m As String
             Dim sql_query_line_m2 As String = " "
             Dim sql_query_line_res As String
-            Dim mm As Integer
+            Dim row_count As Integer
 
             ' The picker text is escaped because it goes inside quotes in the SQL.
             from_date = MySqlHelper.EscapeString(DateTimePicker_from.Text)
@@ -300,12 +300,12 @@ Partial Public Class Form_main
                 collected_data_first = True
             End If
 
-            mm = DataGridView_collected_data.Rows.Count
+            row_count = DataGridView_collected_data.Rows.Count
             ' The row count is shown in the first row header.
-            If mm > 1 Then DataGridView_collected_data.Rows.Item(0).HeaderCell.Value = mm.ToString
+            If row_count > 1 Then DataGridView_collected_data.Rows.Item(0).HeaderCell.Value = row_count.ToString
 
             ' Equal to the limit means the result was probably cut off.
-            If mm = COLLECTED_DATA_LIMIT Then
+            If row_count = COLLECTED_DATA_LIMIT Then
                 If gui_lang = "UA" Then
                     MsgBox("Відображено лише перші " & COLLECTED_DATA_LIMIT & " подій - це програмне обмеження. Необхідно або зменшити період перегляду, або вибрати один об'єкт для перегляду всіх даних (<" & COLLECTED_DATA_LIMIT & ") за вказаний період.")
                 End If

@@ -70,17 +70,17 @@ Partial Public Class Form_main
     ''' swallowed.
     ''' </summary>
     Private Sub Button_export_to_exel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_export_to_exel.Click
-        Dim sff As String
+        Dim export_name As String
         Try
             ' Date.Now is converted with the current culture. Separators such as ':', '/', '.' and
             ' spaces are replaced because some of them are not allowed in file names.
-            sff = Replace((Date.Now), ":", "-")
-            sff = Replace(sff, " ", "_")
-            sff = Replace(sff, ".", "-")
-            sff = Replace(sff, "/", "-")
-            sff = "Export_" & sff
+            export_name = Replace((Date.Now), ":", "-")
+            export_name = Replace(export_name, " ", "_")
+            export_name = Replace(export_name, ".", "-")
+            export_name = Replace(export_name, "/", "-")
+            export_name = "Export_" & export_name
             SaveFileDialog1.Filter = "Excel Format (*.xls)|*.xls"
-            SaveFileDialog1.FileName = sff
+            SaveFileDialog1.FileName = export_name
             SaveFileDialog1.InitialDirectory = Application.StartupPath
             If (SaveFileDialog1.ShowDialog() = DialogResult.OK) Then
                 FlNm = SaveFileDialog1.FileName

@@ -433,8 +433,8 @@ Partial Public Class Form_main
 
 
     ''' <summary>
-    ''' Background job that sums mileage per object for from_date to to_date: d2 is the total and d3
-    ''' to d6 are the speed bands.
+    ''' Background job that sums mileage per object for from_date to to_date: amount_distance is the
+    ''' total and amount_distance_10 to amount_distance_40 are the speed bands.
     ''' </summary>
     Private Sub bw_probeg_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
         Try
@@ -454,8 +454,8 @@ Partial Public Class Form_main
             Dim lon_old As String = ""
             Dim lat_old As String = ""
             Dim speed_ As String
-            Dim d1, d2, d3, d4, d5, d6, speed_val As Double
-            d1 = 0 : d2 = 0 : d3 = 0 : d4 = 0 : d5 = 0 : d6 = 0
+            Dim distance, amount_distance, amount_distance_10, amount_distance_20, amount_distance_30, amount_distance_40, speed_val As Double
+            distance = 0 : amount_distance = 0 : amount_distance_10 = 0 : amount_distance_20 = 0 : amount_distance_30 = 0 : amount_distance_40 = 0
             speed_val = 0
             ' ReportProgress throws InvalidOperationException unless the worker has
             ' WorkerReportsProgress set.
@@ -475,7 +475,7 @@ Partial Public Class Form_main
                 ' Reset for each object so the first point of one object is never joined to the
                 ' last point of the previous one.
                 lon_old = "" : lat_old = ""
-                d1 = 0 : d2 = 0 : d3 = 0 : d4 = 0 : d5 = 0 : d6 = 0
+                distance = 0 : amount_distance = 0 : amount_distance_10 = 0 : amount_distance_20 = 0 : amount_distance_30 = 0 : amount_distance_40 = 0
                 speed_val = 0
                 ' At most 200000 events per object are read for the period. Later points beyond
                 ' that limit are not counted.
@@ -512,15 +512,15 @@ Partial Public Class Form_main
                     ' stops add no jitter distance.
                     If (lon <> "" And lat <> "") And speed_val >= SPEED_MIN Then
                         If (lon_old <> "" And lat_old <> "") Then
-                            d1 = calculateDistance(lat_old, lon_old, lat, lon)
-                            d2 += d1
+                            distance = calculateDistance(lat_old, lon_old, lat, lon)
+                            amount_distance += distance
                             ' The end point's speed picks the band: up to 20, over 20 to 60, over
-                            ' 60 to 100, over 100. A 1.5 segment ending at speed 45 adds 1.5 to d2
-                            ' and to d4.
-                            If speed_val <= 20 Then d3 += d1
-                            If speed_val > 20 And speed_val <= 60 Then d4 += d1
-                            If speed_val > 60 And speed_val <= 100 Then d5 += d1
-                            If speed_val > 100 Then d6 += d1
+                            ' 60 to 100, over 100. A 1.5 segment ending at speed 45 adds 1.5 to
+                            ' amount_distance and to amount_distance_20.
+                            If speed_val <= 20 Then amount_distance_10 += distance
+                            If speed_val > 20 And speed_val <= 60 Then amount_distance_20 += distance
+                            If speed_val > 60 And speed_val <= 100 Then amount_distance_30 += distance
+                            If speed_val > 100 Then amount_distance_40 += distance
                         End If
                         lon_old = lon
                         lat_old = lat

@@ -29,9 +29,9 @@ Partial Public Class Form_main
             prev_lon = ""
             prev_lat = ""
 
-            Dim prev_v, total_len As Double
+            Dim segment_len, total_len As Double
 
-            prev_v = 0
+            segment_len = 0
             total_len = 0
 
             Dim balloon_content As String
@@ -473,8 +473,8 @@ Partial Public Class Form_main
                                 If prev_lon = "" Or prev_lat = "" Then
 
                                 Else
-                                    prev_v = calculateDistance(CDbl(prev_lat), CDbl(prev_lon), CDbl(data_lat), CDbl(data_lon))
-                                    total_len = total_len + prev_v
+                                    segment_len = calculateDistance(CDbl(prev_lat), CDbl(prev_lon), CDbl(data_lat), CDbl(data_lon))
+                                    total_len = total_len + segment_len
 
                                 End If
 
@@ -557,9 +557,9 @@ Partial Public Class Form_main
 
                 Dim counter As Integer
                 counter = 0
-                Dim select_acc As String
+                Dim selected_obj As String
 
-                select_acc = ""
+                selected_obj = ""
 
                 Dim data_len As Integer
                 data_len = DataGridView_collected_data.Rows.Count
@@ -571,10 +571,10 @@ Partial Public Class Form_main
                     For i = 1 To data_len
 
                         ' Only a selected object cell (column 1) narrows this mode to one
-                        ' object. With none selected, select_acc stays empty and rows of all
+                        ' object. With none selected, selected_obj stays empty and rows of all
                         ' objects are drawn.
                         If DataGridView_collected_data(1, i - 1).Selected = True Then
-                            select_acc = DataGridView_collected_data(1, i - 1).Value.ToString
+                            selected_obj = DataGridView_collected_data(1, i - 1).Value.ToString
                             i = data_len
                         End If
 
@@ -587,7 +587,7 @@ Partial Public Class Form_main
 
                     obj_name = DataGridView_collected_data(1, i - 1).Value.ToString
 
-                    If select_acc.Equals("") Or select_acc.Equals(obj_name) Then
+                    If selected_obj.Equals("") Or selected_obj.Equals(obj_name) Then
 
                         data_lon = DataGridView_collected_data(3, i - 1).Value.ToString
                         data_lat = DataGridView_collected_data(4, i - 1).Value.ToString
@@ -714,9 +714,9 @@ Partial Public Class Form_main
 
                 Dim counter As Integer
                 counter = 0
-                Dim select_acc As String
+                Dim selected_obj As String
 
-                select_acc = ""
+                selected_obj = ""
 
                 Dim data_len As Integer
                 data_len = DataGridView_collected_data.Rows.Count
@@ -729,13 +729,13 @@ Partial Public Class Form_main
                         ' Only objects whose column 4 value is false are drawn.
                         If Not DataGridView_objects_data(4, row.Index).Value Then
 
-                            select_acc = DataGridView_objects_data(1, row.Index).Value.ToString
+                            selected_obj = DataGridView_objects_data(1, row.Index).Value.ToString
 
                             For i = 1 To data_len
 
                                 obj_name = DataGridView_collected_data(1, i - 1).Value.ToString
 
-                                If select_acc.Equals(obj_name) Then
+                                If selected_obj.Equals(obj_name) Then
 
                                     data_lon = DataGridView_collected_data(3, i - 1).Value.ToString
                                     data_lat = DataGridView_collected_data(4, i - 1).Value.ToString

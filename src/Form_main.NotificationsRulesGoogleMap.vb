@@ -24,10 +24,10 @@ Partial Public Class Form_main
     ''' and 85 are always left out, and at most 500 rows are read.
     ''' </summary>
     Private Sub load_report_sensor_list()
-        Dim sensor_where1 As String
+        Dim sensor_query As String
         Dim device_code As String
 
-        sensor_where1 = ""
+        sensor_query = ""
         device_code = ""
 
         Dim command As New MySqlCommand
@@ -50,7 +50,7 @@ Partial Public Class Form_main
 
             ComboBox_report_sensor_id.Items.Clear()
             ' This prompt is added whatever gui_lang is. For a value other than UA, RU or EN the
-            ' name list gets no prompt and sensor_where1 stays empty, so ExecuteReader throws into
+            ' name list gets no prompt and sensor_query stays empty, so ExecuteReader throws into
             ' the catch, which shows the error, and nothing is selected.
             ComboBox_report_sensor_id.Items.Add("Выберите sensor")
             command.Connection = conn
@@ -58,11 +58,11 @@ Partial Public Class Form_main
 
             Dim id_object As String = ComboBox_report_object_device_code_list.Text.ToString()
 
-            sensor_where1 = ""
+            sensor_query = ""
             ' !!!предыдущий вариант, с проверкой по уникальному списку`
 
             If gui_lang = "UA" Then
-                sensor_where1 = "select s.sensor, r.sensorid " + _
+                sensor_query = "select s.sensor, r.sensorid " + _
                    "from sensors_ua s," + _
                    "(select DISTINCT(d.sensor_id) as sensorid " + _
                    "FROM events_details d, " + _
@@ -73,7 +73,7 @@ Partial Public Class Form_main
                    "where (s.sensor_id=r.sensorid) and (s.sensor_id<>84) and (s.sensor_id<>85) limit 500"
             End If
             If gui_lang = "RU" Then
-                sensor_where1 = "select s.sensor, r.sensorid " +
+                sensor_query = "select s.sensor, r.sensorid " +
                                 "from sensors s," +
                                 "(select DISTINCT(d.sensor_id) as sensorid " +
                                 "FROM events_details d, " +
@@ -85,7 +85,7 @@ Partial Public Class Form_main
             End If
 
             If gui_lang = "EN" Then
-                sensor_where1 = "select s.sensor, r.sensorid " +
+                sensor_query = "select s.sensor, r.sensorid " +
                                 "from sensors_en s," +
                                 "(select DISTINCT(d.sensor_id) as sensorid " +
                                 "FROM events_details d, " +
@@ -102,7 +102,7 @@ Partial Public Class Form_main
                 ' device within the range are listed, not every sensor seen in the range. With no
                 ' event in the range, max() yields NULL, nothing joins, and only the prompt
                 ' remains.
-                sensor_where1 = "select s.sensor, r.sensorid " +
+                sensor_query = "select s.sensor, r.sensorid " +
                                 "from sensors_ua s," +
                                 "(select DISTINCT(d.sensor_id) as sensorid " +
                                 "FROM events_details d, " +
@@ -113,7 +113,7 @@ Partial Public Class Form_main
             End If
 
             If gui_lang = "RU" Then
-                sensor_where1 = "select s.sensor, r.sensorid " +
+                sensor_query = "select s.sensor, r.sensorid " +
                                 "from sensors s," +
                                 "(select DISTINCT(d.sensor_id) as sensorid " +
                                 "FROM events_details d, " +
@@ -124,7 +124,7 @@ Partial Public Class Form_main
             End If
 
             If gui_lang = "EN" Then
-                sensor_where1 = "select s.sensor, r.sensorid " +
+                sensor_query = "select s.sensor, r.sensorid " +
                                 "from sensors_en s," +
                                 "(select DISTINCT(d.sensor_id) as sensorid " +
                                 "FROM events_details d, " +
@@ -135,8 +135,8 @@ Partial Public Class Form_main
             End If
 
             ' The box shows the SQL text with its @ placeholders, not the values bound below.
-            RichTextBox1.Text = sensor_where1
-            command.CommandText = sensor_where1
+            RichTextBox1.Text = sensor_query
+            command.CommandText = sensor_query
             command.Parameters.AddWithValue("@device_code", id_object)
             ' from_date and to_date are passed as strings, and BETWEEN includes both ends of the
             ' range.

@@ -17,21 +17,21 @@ Partial Public Class Form_main
             Button_object_save.BackColor = button_color
             object_refresh = True
             Dim dt As New DataTable
-            Dim sql, qwery As String
+            Dim sql, user_filter As String
             sql = ""
 
-            qwery = ""
+            user_filter = ""
             If user_profile.admin = True Then
-                qwery = ""
+                user_filter = ""
             Else
                 ' LIKE with %name% matches substrings, so account_user "ann" also matches a user
                 ' field "joanna". A % or _ inside the name acts as a wildcard too.
-                qwery = " and (user like @account_user) "
+                user_filter = " and (user like @account_user) "
             End If
 
             ' account_id is an Integer, so its text is digits only. The user filter is passed as a
             ' parameter.
-            sql = "SELECT out_of_sevice, name, description, device_code, is_blocked, contacts, notes, lon, lat, color, device_phone, device_password, odometer, user, account_id, object_id, groups FROM objects where (account_id=" + account_id.ToString + ") " + qwery + " order by name limit 1000"
+            sql = "SELECT out_of_sevice, name, description, device_code, is_blocked, contacts, notes, lon, lat, color, device_phone, device_password, odometer, user, account_id, object_id, groups FROM objects where (account_id=" + account_id.ToString + ") " + user_filter + " order by name limit 1000"
 
             da_ = New MySqlDataAdapter(sql, conn)
             ' Added on every load, and the admin query has no @account_user, so there it goes
@@ -395,7 +395,7 @@ Partial Public Class Form_main
         ' Fills two parallel combo boxes where the sensor name at index i belongs to the id at
         ' index i, so both must gain items in the same order.
         Dim sql As String = ""
-        Dim temp As String = ""
+        Dim device_code As String = ""
         Dim cmd2 As New MySqlCommand
         Try
             ComboBox_notification_sensor.Items.Clear()
@@ -423,7 +423,7 @@ Partial Public Class Form_main
             cmd2.Connection = conn
             ComboBox_notification_object.Text.ToString()
             ' The device code is taken from the combo text, whether typed or selected.
-            temp = ComboBox_notification_device_code.Text.ToString
+            device_code = ComboBox_notification_device_code.Text.ToString
             sql = ""
 
             If gui_lang = "UA" Then
@@ -456,7 +456,7 @@ Partial Public Class Form_main
             cmd2.CommandText = sql
             cmd2.Parameters.AddWithValue("@from_date", from_date)
             cmd2.Parameters.AddWithValue("@to_date", to_date)
-            cmd2.Parameters.AddWithValue("@device_code", temp)
+            cmd2.Parameters.AddWithValue("@device_code", device_code)
             cmd2.Parameters.AddWithValue("@account_id", account_id)
             ' ExecuteReader needs conn already open, unlike Fill, and a MySQL connection allows
             ' one open reader at a time.

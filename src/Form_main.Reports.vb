@@ -40,7 +40,7 @@ Partial Public Class Form_main
         Dim before_parking_coord_lon As String = ""
         Dim before_parking_coord_lat As String = ""
 
-        Dim tmp_data As String
+        Dim speed_text As String
 
         Dim distance As Double = 0
         Dim amount_distance As Double = 0
@@ -369,12 +369,12 @@ Partial Public Class Form_main
                             first_time_stoyanka = True
                             parking_coord_lon = drowsx.Item(1).ToString
                             parking_coord_lat = drowsx.Item(2).ToString
-                            tmp_data = drowsx.Item(3).ToString
-                            If Not (tmp_data.Equals("")) Then
+                            speed_text = drowsx.Item(3).ToString
+                            If Not (speed_text.Equals("")) Then
                                 ' The string is converted to Double implicitly. A non-numeric
                                 ' speed throws and ends the whole report in the Catch below,
                                 ' keeping the rows already added.
-                                speed_data = tmp_data
+                                speed_data = speed_text
                             End If
                             amount_distance = 0
                             first_time_move = False
@@ -390,10 +390,10 @@ Partial Public Class Form_main
 
                             next_parking_coord_lon = drowsx.Item(1).ToString
                             next_parking_coord_lat = drowsx.Item(2).ToString
-                            tmp_data = drowsx.Item(3).ToString
+                            speed_text = drowsx.Item(3).ToString
 
-                            If tmp_data <> "" Then
-                                speed_data = tmp_data
+                            If speed_text <> "" Then
+                                speed_data = speed_text
                             End If
 
                             ' Coordinates follow the latest row only while no change is pending. A
@@ -729,9 +729,9 @@ Partial Public Class Form_main
                         End If
                         parking_coord_lon = drowsx.Item(1).ToString
                         parking_coord_lat = drowsx.Item(2).ToString
-                        tmp_data = drowsx.Item(3).ToString
-                        If tmp_data <> "" Then
-                            speed_data = tmp_data
+                        speed_text = drowsx.Item(3).ToString
+                        If speed_text <> "" Then
+                            speed_data = speed_text
                         End If
 
                         ' Here a speed of exactly 2 already counts, unlike the > 2 rule in the

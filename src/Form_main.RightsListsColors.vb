@@ -175,7 +175,7 @@ Partial Public Class Form_main
     Private Sub make_object_list()
         Try
             Dim row As DataGridViewRow
-            Dim mass() As String
+            Dim groups() As String
             Dim group_exist As Boolean
             ComboBox_notification_object.Items.Clear()
             If gui_lang = "UA" Then ComboBox_notification_object.Items.Add("Виберіть прилад")
@@ -223,10 +223,10 @@ Partial Public Class Form_main
             For Each row In DataGridView_objects_data.Rows
                 If Not row.IsNewRow Then
                     If (Not DataGridView_objects_data.Item(4, row.Index).Value) And (Not DataGridView_objects_data.Item(0, row.Index).Value) Then
-                        mass = DataGridView_objects_data.Item(16, row.Index).Value.ToString.Split(","c)
+                        groups = DataGridView_objects_data.Item(16, row.Index).Value.ToString.Split(","c)
 
-                        If mass.Length > 0 Then
-                            For Each item As String In mass
+                        If groups.Length > 0 Then
+                            For Each item As String In groups
                                 If Not item.Equals("") Then
                                     group_exist = False
 
