@@ -240,6 +240,8 @@ Partial Public Class Form_main
     Private Sub Button_object_save_Click(sender As Object, e As EventArgs) Handles Button_object_save.Click
         Try
             elem_disable()
+            DataGridView_objects_data.EndEdit()
+            BindingContext(DataGridView_objects_data.DataSource).EndCurrentEdit()
             da_.Update(CType(DataGridView_objects_data.DataSource, DataTable))
             load_object_data()
             If gui_lang = "UA" Then : MessageBox.Show("Зміни збережно", "Для інформації", MessageBoxButtons.OK) : End If
@@ -257,6 +259,8 @@ Partial Public Class Form_main
     Private Sub Button_admin_save_Click(sender As Object, e As EventArgs) Handles Button_admin_save.Click
         Try
             elem_disable()
+            DataGridView_admin.EndEdit()
+            BindingContext(DataGridView_admin.DataSource).EndCurrentEdit()
             da_.Update(CType(DataGridView_admin.DataSource, DataTable))
             load_admin_data()
             If gui_lang = "UA" Then : MessageBox.Show("Зміни збережно", "Для інформації", MessageBoxButtons.OK) : End If
@@ -270,6 +274,8 @@ Partial Public Class Form_main
     Private Sub Button_nariad_save_Click(sender As Object, e As EventArgs) Handles Button_nariad_save.Click
         Try
             elem_disable()
+            DataGridView_nariad_data.EndEdit()
+            BindingContext(DataGridView_nariad_data.DataSource).EndCurrentEdit()
             da_.Update(CType(DataGridView_nariad_data.DataSource, DataTable))
             load_nariad_data()
             If gui_lang = "UA" Then : MessageBox.Show("Зміни збережно", "Для інформації", MessageBoxButtons.OK) : End If

@@ -392,6 +392,8 @@ Partial Public Class Form_main
     Private Sub Button_account_save_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button_account_save.Click
         Try
             elem_disable()
+            Me.DataGridView_accounts.EndEdit()
+            Me.BindingContext(Me.DataGridView_accounts.DataSource).EndCurrentEdit()
             Me.da_.Update(CType(Me.DataGridView_accounts.DataSource, Data.DataTable))
             load_account_data()
             If gui_lang = "UA" Then

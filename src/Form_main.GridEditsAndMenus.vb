@@ -34,6 +34,8 @@ Partial Public Class Form_main
         ' is skipped and the grid keeps its unsaved edits.
         elem_disable()
         Try
+            DataGridView_text_color.EndEdit()
+            BindingContext(DataGridView_text_color.DataSource).EndCurrentEdit()
             ' da_ is shared by every save button. Update runs with whatever commands da_ holds at
             ' the click, and the reload after it resets da_.
             da_.Update(CType(DataGridView_text_color.DataSource, DataTable))
@@ -97,6 +99,8 @@ Partial Public Class Form_main
     Private Sub Button_notification_save_Click(sender As Object, e As EventArgs) Handles Button_notification_save.Click
         elem_disable()
         Try
+            DataGridView_notification.EndEdit()
+            BindingContext(DataGridView_notification.DataSource).EndCurrentEdit()
             da_.Update(CType(DataGridView_notification.DataSource, DataTable))
             load_notification_data()
             If gui_lang = "UA" Then
@@ -149,6 +153,8 @@ Partial Public Class Form_main
     Private Sub Button_autoreplace_save_Click(sender As Object, e As EventArgs) Handles Button_autoreplace_save.Click
         elem_disable()
         Try
+            DataGridView_autoreplace.EndEdit()
+            BindingContext(DataGridView_autoreplace.DataSource).EndCurrentEdit()
             da_.Update(CType(DataGridView_autoreplace.DataSource, DataTable))
             load_text_data()
 

@@ -1,9 +1,8 @@
 Module EditTests
-    ''' <summary>Edits a cell as a user would: selects it, sets its value and leaves the row.</summary>
+    ''' <summary>Edits a cell as a user would: selects it, sets its value; the save commits it.</summary>
     Sub EditCell(grid As DataGridView, column As Integer, row As Integer, value As Object)
         grid.CurrentCell = grid(column, row)
         grid(column, row).Value = value
-        grid.BindingContext(grid.DataSource).EndCurrentEdit()
     End Sub
 
     Sub ObjectsAreSaved()
@@ -11,18 +10,19 @@ Module EditTests
         Try
             main.TabControl1.SelectedIndex = 1
             Dim grid = main.DataGridView_objects_data
-            Dim car = RowOf(grid, 1, "Car 2")
-            EditCell(grid, 2, car, "Van 2")
+            ' The top row of the freshly loaded grid.
+            Dim car = 0
+            EditCell(grid, 5, car, "Taras")
             Check(main.Button_object_save.BackColor = main.color_attention, "the edit marks the save button")
             ClickCell(grid, 9, car)
             Check(grid(9, car).Value.ToString() = Color.Black.ToArgb().ToString("X"), "the colour picker stores the colour: " & grid(9, car).Value.ToString())
             main.Button_object_save.PerformClick()
             Check(Messages.Contains("Changes saved"), "saved")
-            Check(Sql("SELECT concat(description, ' ', color) FROM objects WHERE name='Car 2'").ToString() = "Van 2 FF000000", "the row in the database")
+            Check(Sql("SELECT concat(contacts, ' ', color) FROM objects WHERE name='Car 1'").ToString() = "Taras FF000000", "the row in the database")
             Check(main.Button_object_save.BackColor = main.button_color, "the save button is back to normal")
             ' A save the database refuses says why, and the edit stays marked.
             Messages.Clear()
-            EditCell(grid, 1, RowOf(grid, 1, "Car 2"), DBNull.Value)
+            EditCell(grid, 1, 0, DBNull.Value)
             main.Button_object_save.PerformClick()
             Check(Messages.SequenceEqual({"Column 'name' cannot be null"}) AndAlso main.Button_object_save.BackColor = main.color_attention, "refused: " & String.Join(",", Messages))
         Finally
@@ -37,7 +37,9 @@ Module EditTests
             ShowDay(main)
             main.TabControl1.SelectedIndex = 2
             Dim grid = main.DataGridView_nariad_data
-            Dim order = RowOf(grid, 2, "to close")
+            ' The newest order is the top row of the freshly loaded grid.
+            Dim order = 0
+            Check(grid(2, order).Value.ToString() = "to close", "the newest order on top")
             EditCell(grid, 3, order, True)
             Check(grid(7, order).Value.ToString() = "admin" AndAlso TypeOf grid(4, order).Value Is Date, "close time and user stamped")
             main.Button_nariad_save.PerformClick()
