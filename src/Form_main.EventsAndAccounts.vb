@@ -54,6 +54,8 @@ Partial Public Class Form_main
             If db_account_name.Equals(SUPERVISOR) Then
                 load_account_data()
             End If
+            ' The shown tab's table is loaded last, so da_ is again that grid's adapter.
+            TabControl1_SelectedIndexChanged(Me, EventArgs.Empty)
         Catch ex As Exception
         End Try
     End Sub

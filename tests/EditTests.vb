@@ -34,8 +34,9 @@ Module EditTests
         Sql("INSERT INTO patrols (open_time, object_name, open_notes, open_user, account_id) VALUES ('2026-12-01 10:00:00', 'Car 1', 'to close', 'admin', 1)")
         Dim main = SignIn("demo", "demo", "admin", "admin")
         Try
-            ShowDay(main)
+            ' Refresh pressed on the Orders tab.
             main.TabControl1.SelectedIndex = 2
+            ShowDay(main)
             Dim grid = main.DataGridView_nariad_data
             ' The newest order is the top row of the freshly loaded grid.
             Dim order = 0
